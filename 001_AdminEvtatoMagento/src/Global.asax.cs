@@ -1,0 +1,15 @@
+using System.Web;
+using System.Web.Http;
+using System.Web.Mvc;
+
+namespace AdminEvtatoMagento
+{
+    public class WebApiApplication : System.Web.HttpApplication
+    {
+        protected void Application_Start()
+        {
+    
+            GlobalConfiguration.Configure(WebApiConfig.Register);
+        }
+    }
+}
