@@ -627,10 +627,10 @@ nuevoCiclo:
 
             strCadena = objEncriptar.Encripta_Medio(strCadenaEncriptada, 2, True)
 
-            strCadenaAux = strCadena.Substring(0, 7)
+            strCadenaAux = strCadena.Substring(0, 6)
             If strCadenaAux = "EVTATO" Then
 
-                strCadenaAux = strCadena.Substring(7, strCadena.Length - (7))
+                strCadenaAux = strCadena.Substring(6, strCadena.Length - (6))
                 strCadena = strCadenaAux
 
                 strCadenaAux = strCadena.Substring(strCadena.Length - (4), 4)

@@ -10,7 +10,7 @@ Public Class FichaHistorica_SQL
     Public str_mensaje As String
 
     Public MCC_MyFunciones As New Operaciones_SQL
-    Public FG_Validaciones As Validaciones
+    Public FG_Validaciones As New Validaciones
 #Region "FICHA"
     ''' <summary>
     ''' Creates the header, then stores sTexto in 50-character pieces under it. Returns the header

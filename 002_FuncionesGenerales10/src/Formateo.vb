@@ -965,7 +965,7 @@ Public Class Formateo
             ' int_Longitud, which jumps ahead by 3 after "@@|". Three characters are read per
             ' pass, so the loop ends through the ArgumentOutOfRangeException once fewer than
             ' three remain from int_Longitud.
-            For Each chr In str_Cadena
+            For Each chr As Char In str_Cadena
                 Try
                     'Obtiene el Valor de los primeros 3 caracteres
                     str_Caracter1 = (str_Cadena.Substring(int_Longitud, 1))

@@ -121,13 +121,11 @@ Public Class FuncionesConObjetos
             var_Tabla = str_Tabla
         End If
 
-        ' The schema copied is always that of Tables(0), whichever table is searched.
-        dt_DatosRetornados = ds_General.Tables(0).Clone
-
         If objValidaciones.ExisteInfoEnDATASET(ds_General, CType(var_Tabla, Integer)) Then
             'Tomamos los datos de la tabla señalada, Cargamos un
             'DataView para poder trabajar con el
             dv_Datos = ds_General.Tables.Item(var_Tabla).DefaultView
+            dt_DatosRetornados = ds_General.Tables.Item(var_Tabla).Clone
 
             If str_CampoBuscar = "--Todos--" Then
                 str_ValorBuscar = ""
@@ -228,12 +226,11 @@ Public Class FuncionesConObjetos
             var_Tabla = str_Tabla
         End If
 
-        dt_DatosRetornados = ds_General.Tables(0).Clone
-
         If objValidaciones.ExisteInfoEnDATASET(ds_General, CType(var_Tabla, Integer)) Then
             'Tomamos los datos de la tabla señalada, Cargamos un
             'DataView para poder trabajar con el
             dv_Datos = ds_General.Tables.Item(var_Tabla).DefaultView
+            dt_DatosRetornados = ds_General.Tables.Item(var_Tabla).Clone
             '**Los campos que se envían para buscar vienen separados por comas
             arrayCampos = str_Campos_A_Buscar.Split(",")
             ' If no field adds a clause, the filter stays "" and every row is returned.
@@ -323,12 +320,11 @@ Public Class FuncionesConObjetos
             var_Tabla = str_Tabla
         End If
 
-        dt_DatosRetornados = ds_General.Tables(0).Clone
-
         If objValidaciones.ExisteInfoEnDATASET(ds_General, CType(var_Tabla, Integer)) Then
             'Tomamos los datos de la tabla señalada, Cargamos un
             'DataView para poder trabajar con el
             dv_Datos = ds_General.Tables.Item(var_Tabla).DefaultView
+            dt_DatosRetornados = ds_General.Tables.Item(var_Tabla).Clone
 
             If str_CampoBuscar = "--Todos--" Then
                 str_ValorBuscar = ""

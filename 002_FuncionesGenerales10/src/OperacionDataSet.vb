@@ -249,10 +249,10 @@ Public Class OperacionDataSet
                     End If
                 End If
             Next
-        End If
 
-        'Quitar filtro
-        MyDv_Filtrado.RowFilter = ""
+            'Quitar filtro
+            MyDv_Filtrado.RowFilter = ""
+        End If
 
         ' Always returns Nothing, because the function's own return value is never assigned; the
         ' result is the changed Checked state of the grid controls.
