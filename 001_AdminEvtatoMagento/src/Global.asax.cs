@@ -8,7 +8,7 @@ namespace AdminEvtatoMagento
     {
         protected void Application_Start()
         {
-    
+            FilterConfig.RegisterGlobalFilters(GlobalFilters.Filters);
             GlobalConfiguration.Configure(WebApiConfig.Register);
         }
     }

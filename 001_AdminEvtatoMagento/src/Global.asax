@@ -1,0 +1,1 @@
+<%@ Application Inherits="AdminEvtatoMagento.WebApiApplication" Language="C#" %>
