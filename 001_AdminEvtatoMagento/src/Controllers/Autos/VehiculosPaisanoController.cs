@@ -200,10 +200,7 @@ namespace AdminEvtatoMagento.Controllers.Autos
                 ErrorEntidad enError = new ErrorEntidad();
                 enError.ID = exe.HResult;
                 enError.Descripcion = exe.Message;
-                // Unlike the other actions in this controller, the error is written to the entry's
-                // own ID and Descripcion, not its Error property. Clients of this route read the
-                // failure from those fields.
-                listSalidaVehiculosPaisanoEntidad.Add(new SalidaVehiculosPaisanoEntidad { ID = exe.HResult, Descripcion = exe.Message });
+                listSalidaVehiculosPaisanoEntidad.Add(new SalidaVehiculosPaisanoEntidad { Error = enError });
             }
             return listSalidaVehiculosPaisanoEntidad;
         }

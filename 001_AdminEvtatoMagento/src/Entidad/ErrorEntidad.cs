@@ -1,0 +1,8 @@
+namespace Entidad
+{
+    public class ErrorEntidad
+    {
+        public int ID { get; set; }
+        public string Descripcion { get; set; }
+    }
+}
