@@ -5,5 +5,5 @@ cd "$(dirname "$0")/.."
 for p in 001_AdminEvtatoMagento/src/AdminEvtatoMagento.csproj stubs/sqlserver/SqlServerStandIn.csproj \
          002_FuncionesGenerales10/ejemplo/Ejemplo.vbproj \
          002_FuncionesGenerales10/tests/FuncionesGenerales10.Tests.vbproj 001_AdminEvtatoMagento/tests/AdminEvtatoMagento.Tests.csproj; do
-  [ -f "$p" ] && dotnet build -nologo -v q "$p"
+  [ -f "$p" ] && dotnet build -nologo -v q -clp:NoSummary "$p"
 done

@@ -1,0 +1,28 @@
+#!/usr/bin/env bash
+# Installs what is missing, builds everything, starts the services the tests need, and runs the
+# library's VB tests and the app's C# tests under Mono. Ends with "N passed, N failed".
+set -e
+raiz="$(cd "$(dirname "$0")/.." && pwd)"
+cd "$raiz"
+bash scripts/instalar.sh
+bash scripts/compilar.sh
+bash scripts/servicios.sh
+mysql --protocol=tcp -h127.0.0.1 -P13306 -uroot evtato < 001_AdminEvtatoMagento/tests/datos.sql
+paquetes="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')"
+runner="$paquetes/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
+pasaron=0; fallaron=0
+for prueba in 002_FuncionesGenerales10/tests/bin/Debug/net48/FuncionesGenerales10.Tests.dll \
+              001_AdminEvtatoMagento/tests/bin/Debug/net48/AdminEvtatoMagento.Tests.dll; do
+  salida="$(cd "$(dirname "$prueba")" && mono "$runner" "$(basename "$prueba")" -nologo 2>&1)" || true
+  echo "$salida"
+  resumen="$(echo "$salida" | grep -E 'Total: [0-9]+' | tail -1)"
+  if [ -z "$resumen" ]; then fallaron=$((fallaron + 1)); continue; fi
+  total=$(echo "$resumen" | sed -E 's/.*Total: ([0-9]+).*/\1/')
+  errores=$(echo "$resumen" | sed -E 's/.*Errors: ([0-9]+).*/\1/')
+  fallidas=$(echo "$resumen" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
+  omitidas=$(echo "$resumen" | sed -E 's/.*Skipped: ([0-9]+).*/\1/')
+  pasaron=$((pasaron + total - errores - fallidas - omitidas))
+  fallaron=$((fallaron + errores + fallidas))
+done
+echo "$pasaron passed, $fallaron failed"
+[ "$fallaron" -eq 0 ]
