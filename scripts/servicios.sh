@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Starts, each as its own process on loopback, MariaDB (port 13306) with the project's schemas
-# loaded, and the SQL Server stand-in (port 14330) in front of it. State and logs go to run/.
+# loaded, the SQL Server stand-in (port 14330) in front of it, and the image compression
+# stand-in (port 18090). State and logs go to run/.
 set -e
 raiz="$(cd "$(dirname "$0")/.." && pwd)"
 run="$raiz/run"
@@ -24,4 +25,8 @@ done
 if ! (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null; then
   (dotnet "$raiz/stubs/sqlserver/bin/Debug/net10.0/SqlServerStandIn.dll" 14330 127.0.0.1 13306 >"$run/sqlserver.log" 2>&1 &)
   for i in $(seq 30); do (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null && break; sleep 1; done
+fi
+if ! (exec 3<>/dev/tcp/127.0.0.1/18090) 2>/dev/null; then
+  (dotnet "$raiz/stubs/tinypng/bin/Debug/net10.0/TinyPngStandIn.dll" 18090 >"$run/tinypng.log" 2>&1 &)
+  for i in $(seq 30); do (exec 3<>/dev/tcp/127.0.0.1/18090) 2>/dev/null && break; sleep 1; done
 fi

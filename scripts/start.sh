@@ -32,7 +32,7 @@ http {
 }
 CONF
 if ! (exec 3<>/dev/tcp/127.0.0.1/9000) 2>/dev/null; then
-  (cd "$app" && fastcgi-mono-server4 /applications=/:"$app" /socket=tcp:127.0.0.1:9000 >"$run/fastcgi.log" 2>&1 &)
+  (cd "$app" && MONO_IOMAP=all fastcgi-mono-server4 /applications=/:"$app" /socket=tcp:127.0.0.1:9000 >"$run/fastcgi.log" 2>&1 &)
 fi
 if [ -f "$run/nginx.pid" ] && kill -0 "$(cat "$run/nginx.pid")" 2>/dev/null; then
   nginx -c "$run/nginx.conf" -s reload

@@ -11,9 +11,14 @@ mysql --protocol=tcp -h127.0.0.1 -P13306 -uroot evtato < 001_AdminEvtatoMagento/
 paquetes="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')"
 runner="$paquetes/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 pasaron=0; fallaron=0
-for prueba in 002_FuncionesGenerales10/tests/bin/Debug/net48/FuncionesGenerales10.Tests.dll \
-              001_AdminEvtatoMagento/tests/bin/Debug/net48/AdminEvtatoMagento.Tests.dll; do
-  salida="$(cd "$(dirname "$prueba")" && mono "$runner" "$(basename "$prueba")" -nologo 2>&1)" || true
+vb=002_FuncionesGenerales10/tests/bin/Debug/net48/FuncionesGenerales10.Tests.dll
+# WebForms controls switch Mono's ConfigurationManager to the web configuration, so the tests
+# that bind them run in a process of their own.
+for corrida in "$vb -notrait Controles=WebForms" "$vb -trait Controles=WebForms" \
+               "001_AdminEvtatoMagento/tests/bin/Debug/net48/AdminEvtatoMagento.Tests.dll"; do
+  set -- $corrida
+  prueba=$1; shift
+  salida="$(cd "$(dirname "$prueba")" && MONO_IOMAP=all timeout 900 mono "$runner" "$(basename "$prueba")" "$@" -nologo 2>&1)" || true
   echo "$salida"
   resumen="$(echo "$salida" | grep -E 'Total: [0-9]+' | tail -1)"
   if [ -z "$resumen" ]; then fallaron=$((fallaron + 1)); continue; fi

@@ -59,7 +59,7 @@ Public Class Funciones_Imagenes
         End If
 
         Dim API_KEY As String = "YOUR_TINYPNG_API_KEY"
-        Dim uploadUri As String = "https://api.tinypng.com/shrink"
+        Dim uploadUri As String = If(System.Configuration.ConfigurationManager.AppSettings("UrlServicioTinypng"), "https://api.tinypng.com/shrink")
         ' HTTP Basic credentials: user "api", with the key as password, base64-encoded as
         ' "api:key".
         Dim requestData As String = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes("api:" & API_KEY))

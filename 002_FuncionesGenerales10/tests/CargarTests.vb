@@ -1,5 +1,8 @@
 Imports System.Web.UI.WebControls
 
+' Tests of WebForms controls carry the trait Controles=WebForms: under Mono, once a control binds
+' data outside the default AppDomain, System.Web answers ConfigurationManager from its own web
+' configuration, so scripts/test.sh runs them in a process of their own.
 Public Class CargarTests
 
     <Fact>
@@ -17,7 +20,7 @@ Public Class CargarTests
         Assert.Equal("01:00", ds.Tables(0).Rows(1)(1))
     End Sub
 
-    <Fact>
+    <Fact, Trait("Controles", "WebForms")>
     Public Sub CargarDDL_LlenaMesesYSeleccionaElMensaje()
         Dim ddl As New DropDownList
         Call New CargarDDL().LlenarDDL_Mes(ddl, 1, True, "Mes")
@@ -25,7 +28,7 @@ Public Class CargarTests
         Assert.Equal("0", ddl.SelectedValue)
     End Sub
 
-    <Fact>
+    <Fact, Trait("Controles", "WebForms")>
     Public Sub CargarDDL_LlenaDesdeUnaTablaPorNombreOPosicion()
         Dim ds As New DataSet
         Dim t As DataTable = ds.Tables.Add("Marcas")
@@ -42,7 +45,7 @@ Public Class CargarTests
         Assert.Equal("Nissan", porPosicion.SelectedItem.Text)
     End Sub
 
-    <Fact>
+    <Fact, Trait("Controles", "WebForms")>
     Public Sub CargarDDL_AvisaCampoInexistenteYNoLlenaSinDatos()
         Dim ds As New DataSet
         ds.Tables.Add("Vacia").Columns.Add("Id")

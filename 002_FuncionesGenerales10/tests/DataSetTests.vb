@@ -56,7 +56,7 @@ Public Class DataSetTests
         Assert.False(f.Verifica_ExistenciaInformacionDataSet(Datos(), "5", "March", "Modelo"))
     End Sub
 
-    <Fact>
+    <Fact, Trait("Controles", "WebForms")>
     Public Sub BuscarInformacion_LlenaElGridConLoEncontrado()
         Dim grid As New GridView
         Assert.Equal("", New FuncionesConObjetos().BuscarInformacion(Datos(), "1", grid, "Rio", "Modelo"))
@@ -98,7 +98,7 @@ Public Class DataSetTests
         Assert.Equal("Luis", ds.Tables(0).Rows(0)("Nombre"))
     End Sub
 
-    <Fact>
+    <Fact, Trait("Controles", "WebForms")>
     Public Sub MarcarSeleccionadosEnDataGrid_ConTablaVaciaNoFalla()
         Dim ds As DataSet = Datos()
         ds.Tables(1).Rows.Clear()

@@ -3,9 +3,7 @@ Imports System.Configuration
 ' Needs MariaDB and stubs/sqlserver started by scripts/servicios.sh.
 Public Class SqlTests
 
-    ' Read from this assembly's own config file: once a WebControl has bound data, Mono's
-    ' ConfigurationManager answers from the web configuration instead.
-    Private ReadOnly conexion As String = ConfigurationManager.OpenExeConfiguration(GetType(SqlTests).Assembly.Location).ConnectionStrings.ConnectionStrings("Conexion").ConnectionString
+    Private ReadOnly conexion As String = ConfigurationManager.ConnectionStrings("Conexion").ConnectionString
 
     <Fact>
     Public Sub FichaHistorica_GuardaLeeYReemplazaElTexto()
