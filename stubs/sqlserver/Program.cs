@@ -354,10 +354,10 @@ namespace SqlServerStandIn
             string procedimiento = NombreLimpio(l.Texto(largoNombre));
             l.UShort();
             List<ParametroRpc> parametros = new List<ParametroRpc>();
-            while (l.Pos < d.Length && d[l.Pos] != 0xFF && d[l.Pos] != 0x80)
-                parametros.Add(ParametroRpc.Leer(l));
             try
             {
+                while (l.Pos < d.Length && d[l.Pos] != 0xFF && d[l.Pos] != 0x80)
+                    parametros.Add(ParametroRpc.Leer(l));
                 using (MySqlCommand cmd = new MySqlCommand(procedimiento, maria))
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
