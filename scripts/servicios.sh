@@ -20,7 +20,7 @@ CREATE USER IF NOT EXISTS 'evtato'@'127.0.0.1' IDENTIFIED BY 'evtato';
 GRANT ALL ON evtato.* TO 'evtato'@'127.0.0.1';
 SQL
 for f in "$raiz"/002_FuncionesGenerales10/sql/*.sql "$raiz"/001_AdminEvtatoMagento/sql/*.sql; do
-  [ -f "$f" ] && mysql --protocol=tcp -h127.0.0.1 -P13306 -uroot evtato < "$f"
+  mysql --protocol=tcp -h127.0.0.1 -P13306 -uroot evtato < "$f"
 done
 if ! (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null; then
   (dotnet "$raiz/stubs/sqlserver/bin/Debug/net10.0/SqlServerStandIn.dll" 14330 127.0.0.1 13306 >"$run/sqlserver.log" 2>&1 &)
