@@ -56,6 +56,12 @@ CREATE TABLE IF NOT EXISTS TBL_IMAGENES_VEHICULO (
   NumPue VARCHAR(4), Body VARCHAR(50), DrivenWheels VARCHAR(20), CabType VARCHAR(20), UrlImagen VARCHAR(300) NOT NULL
 ) DEFAULT CHARSET = utf8mb4;
 
+-- Each vehicle with its brand's and model's names, as the vehicle procedures read it.
+CREATE OR REPLACE VIEW VW_VEHICULOS AS
+  SELECT v.CveEvtato, v.IdMarca, ma.DesMarcLocal AS DescMarca, v.IdModelo, mo.DescModelo, mo.ImgModelo, v.IdVersion, v.DescVersion,
+         v.IdEstilo, v.Precio, v.ActivoPaisano, v.Sts, v.Usuario
+  FROM TBL_VEHICULOS v JOIN TBL_MARCAS ma ON ma.IdMarca = v.IdMarca JOIN TBL_MODELOS mo ON mo.IdModelo = v.IdModelo;
+
 DELIMITER //
 
 CREATE OR REPLACE PROCEDURE SP_SET_INSERT_PROSPECTO(IN PIN_Nombre VARCHAR(150), IN PIN_Correo VARCHAR(150), IN PIN_Telefono VARCHAR(30), OUT POU_IdProspecto INT)
@@ -190,9 +196,9 @@ END //
 CREATE OR REPLACE PROCEDURE SP_GET_VEHICULOS_05(IN PIN_IdMarca VARCHAR(20), IN PIN_IdModelo VARCHAR(20), IN PIN_IdEstilo VARCHAR(20),
   IN PIN_IdCveAut VARCHAR(30), IN PIN_ActPai VARCHAR(10), IN PIN_Sitio VARCHAR(20))
 BEGIN
-  SELECT v.CveEvtato, v.IdMarca, ma.DesMarcLocal AS DescMarca, v.IdModelo, mo.DescModelo, v.IdVersion, v.DescVersion, v.IdEstilo,
+  SELECT v.CveEvtato, v.IdMarca, v.DescMarca, v.IdModelo, v.DescModelo, v.IdVersion, v.DescVersion, v.IdEstilo,
          v.Precio, v.ActivoPaisano, v.Sts
-  FROM TBL_VEHICULOS v JOIN TBL_MARCAS ma ON ma.IdMarca = v.IdMarca JOIN TBL_MODELOS mo ON mo.IdModelo = v.IdModelo
+  FROM VW_VEHICULOS v
   WHERE (PIN_IdMarca = 'T' OR v.IdMarca = PIN_IdMarca) AND (PIN_IdModelo = 'T' OR v.IdModelo = PIN_IdModelo)
     AND (PIN_IdEstilo = 'T' OR v.IdEstilo = PIN_IdEstilo) AND (PIN_IdCveAut = 'T' OR v.CveEvtato = PIN_IdCveAut)
     AND (PIN_ActPai = 'T' OR v.ActivoPaisano = PIN_ActPai)
@@ -204,9 +210,9 @@ END //
 CREATE OR REPLACE PROCEDURE SP_GET_VEHICULOS_05_I(IN PIN_IdMarca VARCHAR(20), IN PIN_IdModelo VARCHAR(20), IN PIN_IdEstilo VARCHAR(20),
   IN PIN_IdCveAut VARCHAR(30), IN PIN_ActPai VARCHAR(10), IN PIN_Sitio VARCHAR(20))
 BEGIN
-  SELECT v.CveEvtato, v.IdMarca, ma.DesMarcLocal AS DescMarca, v.IdModelo, mo.DescModelo, v.IdVersion, v.DescVersion, v.IdEstilo,
-         v.Precio, v.ActivoPaisano, v.Sts, mo.ImgModelo AS UrlImagen
-  FROM TBL_VEHICULOS v JOIN TBL_MARCAS ma ON ma.IdMarca = v.IdMarca JOIN TBL_MODELOS mo ON mo.IdModelo = v.IdModelo
+  SELECT v.CveEvtato, v.IdMarca, v.DescMarca, v.IdModelo, v.DescModelo, v.IdVersion, v.DescVersion, v.IdEstilo,
+         v.Precio, v.ActivoPaisano, v.Sts, v.ImgModelo AS UrlImagen
+  FROM VW_VEHICULOS v
   WHERE (PIN_IdMarca = 'T' OR v.IdMarca = PIN_IdMarca) AND (PIN_IdModelo = 'T' OR v.IdModelo = PIN_IdModelo)
     AND (PIN_IdEstilo = 'T' OR v.IdEstilo = PIN_IdEstilo) AND (PIN_IdCveAut = 'T' OR v.CveEvtato = PIN_IdCveAut)
     AND (PIN_ActPai = 'T' OR v.ActivoPaisano = PIN_ActPai)
@@ -217,9 +223,9 @@ END //
 CREATE OR REPLACE PROCEDURE SP_GET_VEHICULOS_PAISANO(IN PIN_IdMarca VARCHAR(20), IN PIN_IdModelo VARCHAR(20), IN PIN_IdVersion VARCHAR(20),
   IN PIN_Precio VARCHAR(20), IN PIN_IdEstilo VARCHAR(20), IN PIN_CveEvtato VARCHAR(30), IN PIN_ActivoPaisano VARCHAR(10), IN PIN_Sts VARCHAR(10), IN PIN_Usuario VARCHAR(100))
 BEGIN
-  SELECT v.CveEvtato, v.IdMarca, ma.DesMarcLocal AS DescMarca, v.IdModelo, mo.DescModelo, v.IdVersion, v.DescVersion, v.IdEstilo,
+  SELECT v.CveEvtato, v.IdMarca, v.DescMarca, v.IdModelo, v.DescModelo, v.IdVersion, v.DescVersion, v.IdEstilo,
          v.Precio, v.ActivoPaisano, v.Sts
-  FROM TBL_VEHICULOS v JOIN TBL_MARCAS ma ON ma.IdMarca = v.IdMarca JOIN TBL_MODELOS mo ON mo.IdModelo = v.IdModelo
+  FROM VW_VEHICULOS v
   WHERE (PIN_IdMarca = 'T' OR v.IdMarca = PIN_IdMarca) AND (PIN_IdModelo = 'T' OR v.IdModelo = PIN_IdModelo)
     AND (PIN_IdVersion = 'T' OR v.IdVersion = PIN_IdVersion) AND (PIN_Precio = 'T' OR v.Precio = PIN_Precio)
     AND (PIN_IdEstilo = 'T' OR v.IdEstilo = PIN_IdEstilo) AND (PIN_CveEvtato = 'T' OR v.CveEvtato = PIN_CveEvtato)
@@ -251,8 +257,8 @@ END //
 
 CREATE OR REPLACE PROCEDURE SP_GET_VehiculosSitioTipPub(IN PIN_IdSitio VARCHAR(20), IN PIN_TipPub VARCHAR(10), IN PIN_Sts VARCHAR(10))
 BEGIN
-  SELECT vs.IdSitio, vs.TipPub, vs.CveEvtato, v.IdMarca, v.IdModelo, mo.DescModelo, vs.Sts
-  FROM TBL_VEHICULOS_SITIO vs JOIN TBL_VEHICULOS v ON v.CveEvtato = vs.CveEvtato JOIN TBL_MODELOS mo ON mo.IdModelo = v.IdModelo
+  SELECT vs.IdSitio, vs.TipPub, vs.CveEvtato, v.IdMarca, v.IdModelo, v.DescModelo, vs.Sts
+  FROM TBL_VEHICULOS_SITIO vs JOIN VW_VEHICULOS v ON v.CveEvtato = vs.CveEvtato
   WHERE (PIN_IdSitio = 'T' OR vs.IdSitio = PIN_IdSitio) AND (PIN_TipPub = 'T' OR vs.TipPub = PIN_TipPub) AND (PIN_Sts = 'T' OR vs.Sts = PIN_Sts)
   ORDER BY vs.CveEvtato;
 END //
