@@ -38,3 +38,33 @@ Public Class ArchivosTests
     End Sub
 
 End Class
+
+<CollectionDefinition("DirectorioDeTrabajo", DisableParallelization:=True)>
+Public Class DirectorioDeTrabajo
+End Class
+
+' Changes the process's working directory, so it runs alone.
+<Collection("DirectorioDeTrabajo")>
+Public Class LogFechadoTests
+
+    <Fact>
+    Public Sub EnviaTextoLog_EscribeEnLaRutaFechadaBajoCLOGS()
+        Dim anterior As String = Directory.GetCurrentDirectory()
+        Dim trabajo As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Directory.CreateDirectory(trabajo)
+        Directory.SetCurrentDirectory(trabajo)
+        Try
+            Dim log As New FuncionesArchivosLog
+            Assert.Equal("1", log.EnviaTextoLog("Alta de cliente Ana", "altas", "clientes"))
+            Assert.Equal("1", log.EnviaTextoLog("Alta de cliente Luis", "altas", "clientes"))
+            Dim hoy As Date = Date.Now
+            Dim meses() As String = {"Enero", "Febrero", "Marzo", "Abril", "Mayo", "Junio", "Julio", "Agosto", "Septiembre", "Octubre", "Noviembre", "Diciembre"}
+            Dim archivo As String = Path.Combine(trabajo, "C:", "LOGS", "altas", hoy.Year.ToString(),
+                                                 hoy.ToString("MM") & "-" & meses(hoy.Month - 1), "clientes_" & hoy.ToString("dd") & ".txt")
+            Assert.Equal({"Alta de cliente Ana", "Alta de cliente Luis"}, File.ReadAllLines(archivo))
+        Finally
+            Directory.SetCurrentDirectory(anterior)
+        End Try
+    End Sub
+
+End Class
