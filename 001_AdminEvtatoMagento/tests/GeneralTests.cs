@@ -1,4 +1,8 @@
 using System.Linq;
+using System.Net;
+using System.Net.Http;
+using System.Web.Http;
+using Entidad;
 using AdminEvtatoMagento.Controllers.Casa;
 using AdminEvtatoMagento.Controllers.General;
 using Newtonsoft.Json.Linq;
@@ -39,10 +43,19 @@ namespace AdminEvtatoMagento.Tests
         }
 
         [Fact]
-        public void ImagesHome_UnInsertFallidoDevuelveElMensaje()
+        public void Inserts_UnFalloLlegaComoError500ConElMensaje()
         {
-            string respuesta = new TBL_IMAGES_HOMEController().INSERT_TBL_IMAGES_HOME(JObject.Parse("{\"STATUS\":\"1\"}"));
-            Assert.Contains("IH_NOMBRE_IMG", respuesta);
+            var imagenes = new TBL_IMAGES_HOMEController { Request = new HttpRequestMessage(), Configuration = new HttpConfiguration() };
+            var promociones = new TBL_PROMOCIONES_DEL_MESController { Request = new HttpRequestMessage(), Configuration = new HttpConfiguration() };
+            var fallos = new[]
+            {
+                Assert.Throws<HttpResponseException>(() => imagenes.INSERT_TBL_IMAGES_HOME(JObject.Parse("{\"STATUS\":\"1\"}"))),
+                Assert.Throws<HttpResponseException>(() => promociones.INSERT_TBL_PROMOCIONES_DEL_MES(JObject.Parse("{\"NombreImg\":\"x.jpg\"}")))
+            };
+            Assert.All(fallos, f => Assert.Equal(HttpStatusCode.InternalServerError, f.Response.StatusCode));
+            var mensajes = fallos.Select(f => ((ErrorEntidad)((ObjectContent)f.Response.Content).Value).Descripcion).ToArray();
+            Assert.Contains("IH_NOMBRE_IMG", mensajes[0]);
+            Assert.Contains("IdCatDet", mensajes[1]);
         }
 
         [Fact]
@@ -120,11 +133,12 @@ namespace AdminEvtatoMagento.Tests
         }
 
         [Fact]
-        public void Bic_EjecutaLaConsultaDadaEnOrden()
+        public void Bic_DaLosVigentesDelGrupoEnOrden()
         {
             var filas = new BICController().F_DsBic_Grupo("A");
             Assert.Equal(new[] { "Dos", "Uno" }, filas.Select(f => f.DESCRIPCION));
             Assert.Equal(10.25m, filas[0].ON_IMPPES);
+            Assert.Equal("Cuatro", Assert.Single(new BICController().F_DsBic_Grupo("B")).DESCRIPCION);
         }
     }
 }

@@ -13,7 +13,7 @@ INSERT INTO Tbl_Sucursales VALUES
   (2, 'Norte', 'Av. Norte 2', 'Monterrey', 'Norte', '64000', 'Nuevo León', '8180002', '', '', '1', 'B', '2', '1'),
   (3, 'Sur', 'Sur 3', 'Coyoacán', 'Sur', '04000', 'CDMX', '5550003', '', '', '0', 'A', '1', '0');
 INSERT INTO TBL_VACANTES VALUES (1, 'Vendedor', 'Enero 2025', 'Venta de autos', 'Licencia'), (2, 'Gerente', 'Febrero 2025', 'Dirige la agencia', 'Experiencia');
-INSERT INTO BIC_Vigentes VALUES (1, 'A', 'Uno', 'T', 20.50), (2, 'A', 'Dos', 'T', 10.25), (3, 'B', 'Tres', 'F', 1.00);
+INSERT INTO BIC_Vigentes VALUES (1, 'A', 'Uno', 'T', 20.50), (2, 'A', 'Dos', 'T', 10.25), (3, 'B', 'Tres', 'F', 1.00), (4, 'B', 'Cuatro', 'T', 5.00);
 INSERT INTO TBL_MARCAS VALUES (1, 'Nissan'), (2, 'Kia'), (3, 'Otra');
 INSERT INTO TBL_MARCAS_SITIO VALUES (2, 1), (2, 2), (1, 3);
 INSERT INTO TBL_MODELOS VALUES (10, 1, 'Versa', 'versa.png'), (11, 1, 'March', 'march.png'), (20, 2, 'Rio', 'rio.png'), (30, 3, 'X', 'x.png');

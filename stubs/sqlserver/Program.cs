@@ -1,6 +1,7 @@
 // Stand-in for SQL Server, used because SQL Server can't be had on these machines.
 // It listens on a loopback TCP port, speaks the part of TDS 7.4 that System.Data.SqlClient uses
-// (PRELOGIN without encryption, LOGIN7, SQL batches, RPC calls of stored procedures, attention)
+// (PRELOGIN without encryption, LOGIN7, SQL batches, RPC calls of stored procedures and of
+// sp_executesql, attention)
 // and hands every statement on to MariaDB through MySqlConnector: every answer comes from MariaDB.
 //   dotnet run -- [listen port, default 14330] [MariaDB host, default 127.0.0.1] [MariaDB port, default 3306]
 using System;
@@ -346,21 +347,30 @@ namespace SqlServerStandIn
             Lector l = new Lector(d);
             l.Pos = (int)BitConverter.ToUInt32(d, 0);
             int largoNombre = l.UShort();
-            if (largoNombre == 0xFFFF)
+            // ProcID 10 is sp_executesql: SQL text with parameters (its statement, its
+            // declarations, then the values by name), which SqlClient sends for a text command
+            // that has parameters. It runs as that text, the values bound by their names.
+            int procId = largoNombre == 0xFFFF ? l.UShort() : 0;
+            if (largoNombre == 0xFFFF && procId != 10)
             {
-                Enviar(Error(2812, "Solo se admiten procedimientos por nombre (ProcID " + l.UShort() + ")", 16), Tokens.Done(0xFE, 0x02, 0));
+                Enviar(Error(2812, "Solo se admiten procedimientos por nombre y sp_executesql (ProcID " + procId + ")", 16), Tokens.Done(0xFE, 0x02, 0));
                 return;
             }
-            string procedimiento = NombreLimpio(l.Texto(largoNombre));
+            string procedimiento = procId == 10 ? null : NombreLimpio(l.Texto(largoNombre));
             l.UShort();
             List<ParametroRpc> parametros = new List<ParametroRpc>();
             try
             {
                 while (l.Pos < d.Length && d[l.Pos] != 0xFF && d[l.Pos] != 0x80)
                     parametros.Add(ParametroRpc.Leer(l));
+                if (procId == 10)
+                {
+                    procedimiento = (string)parametros[0].Valor;
+                    parametros.RemoveRange(0, Math.Min(2, parametros.Count));
+                }
                 using (MySqlCommand cmd = new MySqlCommand(procedimiento, maria))
                 {
-                    cmd.CommandType = CommandType.StoredProcedure;
+                    cmd.CommandType = procId == 10 ? CommandType.Text : CommandType.StoredProcedure;
                     foreach (ParametroRpc p in parametros)
                     {
                         MySqlParameter mp = new MySqlParameter(p.Nombre.TrimStart('@'), p.Valor ?? DBNull.Value);

@@ -33,10 +33,16 @@ namespace Business
 
         public static List<T> Consultar<T>(string procedimiento, params SqlParameter[] parametros) where T : new()
         {
+            return Consultar<T>(CommandType.StoredProcedure, procedimiento, parametros);
+        }
+
+        /// <summary>Runs a procedure or SQL text with its parameters and returns its rows as T.</summary>
+        public static List<T> Consultar<T>(CommandType tipo, string comando, params SqlParameter[] parametros) where T : new()
+        {
             using (SqlConnection cn = new SqlConnection(Conexion))
-            using (SqlCommand cmd = new SqlCommand(procedimiento, cn))
+            using (SqlCommand cmd = new SqlCommand(comando, cn))
             {
-                cmd.CommandType = CommandType.StoredProcedure;
+                cmd.CommandType = tipo;
                 cmd.Parameters.AddRange(parametros);
                 DataTable tabla = new DataTable();
                 new SqlDataAdapter(cmd).Fill(tabla);

@@ -1,20 +1,15 @@
-using System;
 using System.Collections.Generic;
 using System.Data;
-using FuncionesGenerales10;
+using System.Data.SqlClient;
 
 namespace Business.Casa
 {
     public class BusinessBic
     {
-        /// <summary>Runs the SQL text it is given, as it is, and returns its rows as T.</summary>
-        public List<T> F_DsBic_Grupo<T>(string sQuery) where T : new()
+        /// <summary>Runs the SQL text it is given, with its parameters, and returns its rows as T.</summary>
+        public List<T> F_DsBic_Grupo<T>(string sQuery, params SqlParameter[] parametros) where T : new()
         {
-            DataSet ds = new Operaciones_SQL().TraeDataSetSQL(sQuery, Datos.Conexion);
-            DataTable tabla = ds.Tables[0];
-            if (tabla.TableName == "ERROR" && Convert.ToString(tabla.Rows[0]["CODIGO"]) == "0")
-                throw new Exception(Convert.ToString(tabla.Rows[0]["MENSAJE"]));
-            return Datos.Convertir<T>(tabla);
+            return Datos.Consultar<T>(CommandType.Text, sQuery, parametros);
         }
     }
 }

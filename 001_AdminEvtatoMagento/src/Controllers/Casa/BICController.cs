@@ -7,6 +7,7 @@ using Entidad.Casa;
 using Entidad.General;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
+using Business;
 using Business.Casa;
 
 namespace AdminEvtatoMagento.Controllers.Casa
@@ -25,7 +26,8 @@ namespace AdminEvtatoMagento.Controllers.Casa
             {
                 ListaBicGrupoEntidad = new BusinessBic().F_DsBic_Grupo<BicVigenteEntidad>
                 (
-                    "SELECT * FROM BIC_Vigentes WHERE (VALOR = 'T') ORDER BY ON_IMPPES"
+                    "SELECT * FROM BIC_Vigentes WHERE (VALOR = 'T') AND (GRUPO = @GRUPO) ORDER BY ON_IMPPES",
+                    Datos.Entrada("@GRUPO", pGrupoBic)
                 );
             }
             catch (Exception ex)

@@ -5,6 +5,7 @@ using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using System;
 using System.Collections.Generic;
+using System.Net;
 using System.Net.Http;
 using System.Web.Http;
 
@@ -72,7 +73,7 @@ namespace AdminEvtatoMagento.Controllers.General
                 pError.ID = ex.HResult;
                 pError.Descripcion = ex.Message;
 
-                vID_IMAGE_HOME = pError.Descripcion;
+                throw new HttpResponseException(Request.CreateResponse(HttpStatusCode.InternalServerError, pError));
             }
 
             return vID_IMAGE_HOME;

@@ -6,6 +6,7 @@ using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using System;
 using System.Collections.Generic;
+using System.Net;
 using System.Net.Http;
 using System.Web.Http;
 
@@ -83,7 +84,7 @@ namespace AdminEvtatoMagento.Controllers.General
                 pError.ID = ex.HResult;
                 pError.Descripcion = ex.Message;
 
-                vIdPromo = pError.Descripcion;
+                throw new HttpResponseException(Request.CreateResponse(HttpStatusCode.InternalServerError, pError));
             }
 
             return vIdPromo;
