@@ -33,7 +33,7 @@ Public Class CargarDDL
         Next
     End Sub
     Public Function LlenarDDL_Minuto(ByVal ElementoLLenar As DropDownList, ByVal sIngresarMensaje As Boolean, ByVal bMostrarTitulo As Boolean, ByVal sTexto As String) As DropDownList
-        Dim iMes As Integer = 1
+        Dim iMes As Integer = 0
         ElementoLLenar.Items.Clear()
         If sIngresarMensaje Then
             ' Value "0" marks the prompt, and Verifica_ExistenciaInformacionDataSet looks for that
@@ -41,9 +41,9 @@ Public Class CargarDDL
             ElementoLLenar.Items.Add(New ListItem(sTexto, "0"))
         End If
 
-        ' Minutes run 01 to 60 inclusive, with no 00 entry. Text and value are the same, including
-        ' the " Minutos" suffix when a title is shown.
-        While Not iMes > 60
+        ' Minutes run 00 to 59. Text and value are the same, including the " Minutos" suffix when a
+        ' title is shown.
+        While Not iMes > 59
             Dim sTextoDescripcion As String
 
             If Not bMostrarTitulo Then
@@ -81,14 +81,14 @@ Public Class CargarDDL
     ''' <param name="bMostrarTitulo">visualiza AM,PM,Horas</param>
     Public Function Llenar_Horas(ByVal ElementoLLenar As DropDownList, ByVal bHoraMilitar As Boolean, ByVal bMostrar30Minutos As Boolean, ByVal bMostrar00Minutos As Boolean, ByVal bMostrarTitulo As Boolean, ByVal sIngresarMensaje As Boolean, ByVal sTexto As String) As DropDownList
 
-        Dim iMes As Integer = 1
+        Dim iMes As Integer = 0
         ElementoLLenar.Items.Clear()
 
         If sIngresarMensaje Then
             ElementoLLenar.Items.Add(New ListItem(sTexto, "0"))
         End If
 
-        ' Hours run 1 to 23, so there is never a 00 or 24 entry.
+        ' Hours run 0 to 23, so there is never a 24 entry.
         While Not iMes > 23
             Dim sSimboloposterior As String
             Dim sSimboloAnterior As String
@@ -108,13 +108,13 @@ Public Class CargarDDL
                 End If
                 sValor = FormateaConceroInicial(iMes.ToString())
             Else
-                ' In 12-hour mode hours 13 to 23 appear only with a title, shown as hour minus 12
-                ' plus " PM", so 15 gives "03 PM". Without a title they become "X" and are
-                ' skipped, leaving 01 to 12. Hour 12 stays "12 AM".
-                If iMes > 12 Then
+                ' In 12-hour mode midnight and hours 13 to 23 appear only with a title: midnight as
+                ' "12 AM", the others as hour minus 12 plus " PM", so 15 gives "03 PM". Without a
+                ' title they become "X" and are skipped, leaving 01 to 12. Noon is "12 PM".
+                If iMes > 12 Or iMes = 0 Then
                     If bMostrarTitulo Then
-                        sSimboloAnterior = " PM"
-                        sValor = FormateaConceroInicial(iMes - 12)
+                        sSimboloAnterior = If(iMes = 0, " AM", " PM")
+                        sValor = FormateaConceroInicial(If(iMes = 0, 12, iMes - 12))
                     Else
                         sSimboloAnterior = ""
                         sValor = "X"
@@ -123,7 +123,7 @@ Public Class CargarDDL
                 Else
 
                     If bMostrarTitulo Then
-                        sSimboloAnterior = " AM"
+                        sSimboloAnterior = If(iMes = 12, " PM", " AM")
                     Else
                         sSimboloAnterior = ""
                     End If
@@ -160,17 +160,17 @@ Public Class CargarDDL
                     End If
                     sValor = FormateaConceroInicial(iMes.ToString())
                 Else
-                    If iMes > 12 Then
+                    If iMes > 12 Or iMes = 0 Then
                         If bMostrarTitulo Then
-                            sSimboloAnterior = " PM"
-                            sValor = FormateaConceroInicial(iMes - 12)
+                            sSimboloAnterior = If(iMes = 0, " AM", " PM")
+                            sValor = FormateaConceroInicial(If(iMes = 0, 12, iMes - 12))
                         Else
                             sSimboloAnterior = ""
                             sValor = "X"
                         End If
                     Else
                         If bMostrarTitulo Then
-                            sSimboloAnterior = " AM"
+                            sSimboloAnterior = If(iMes = 12, " PM", " AM")
                         Else
                             sSimboloAnterior = ""
                         End If
@@ -421,7 +421,9 @@ Public Class CargarDDL
 
         ' The comparison is inclusive, so iNumeroMeses + 1 items are added. For example, "11"
         ' gives twelve entries starting at dFechaInicial's month. iNumeroMeses is a String and is
-        ' converted to a number for this comparison.
+        ' converted to a number for this comparison. From "12" on a month would repeat, so the
+        ' value then carries the year too, and the ByRef bIndiceCompletoYYYYMM says so.
+        If iNumeroMeses >= 12 Then bIndiceCompletoYYYYMM = True
         While iTotal <= (iNumeroMeses)
 
             Dim str_Dato As String
@@ -439,8 +441,7 @@ Public Class CargarDDL
                 str_Mes = FormateaConceroInicial(dFecha.Month.ToString())
             Else
                 ' With the full index the value is year plus padded month, so year 2024, month 3
-                ' gives "202403". Without it the value is only "03", which repeats once the
-                ' sequence spans more than twelve months.
+                ' gives "202403". Without it the value is only "03".
                 str_Mes = dFecha.Year.ToString() + FormateaConceroInicial(dFecha.Month.ToString())
             End If
             ElementoLLenar.Items.Add(New ListItem(str_Dato + sSimboloSeparacion + dFecha.Year.ToString(), str_Mes))
@@ -478,8 +479,9 @@ Public Class CargarDDL
 
         Try
             ds_Tablas = Ds_Informacion
-            ' Items are never cleared in this method. If the table check fails, whatever the list
-            ' already held stays, and only the prompt may be appended.
+            ' The list starts empty on every call. If the table check fails, only the prompt may
+            ' be added.
+            ElementoLLenar.Items.Clear()
             If MyVal.ExisteInfoEnDATASET(ds_Tablas, val_Clave) Then
 
                 If Not MyVal.VerificaExistenciaCampo(ds_Tablas, val_Clave, sCampoClave) Then

@@ -15,7 +15,7 @@ Public Class Cargar_Informacion
         Dim Ds_Retorno As New DataSet
         Dim ob_Ds As New OperacionDataSet
         Dim InfoMinuto As String
-        iIndice = 1
+        iIndice = 0
 
         sSQL = "Indice|S¬Minutos|S"
         Ds_Retorno = ob_Ds.Crear_DataSet_String(sSQL)
@@ -25,8 +25,8 @@ Public Class Cargar_Informacion
             Ds_Retorno = ob_Ds.LlenaInfo_DataSet_String(Ds_Retorno, sSQL)
         End If
 
-        'Llena Datos
-        While iIndice <= 60
+        'Llena Datos, minutos 00 a 59
+        While iIndice <= 59
             InfoMinuto = ""
             If bMostrarTitulo = False Then
                 'Quitar Titulo
@@ -37,7 +37,8 @@ Public Class Cargar_Informacion
             End If
 
 
-            sSQL = "Indice|" & InfoMinuto & "|S¬Minutos|" & InfoMinuto & "|S"
+            ' The index is the plain minute; only the description carries the title.
+            sSQL = "Indice|" & FormateaConceroInicial(iIndice.ToString) & "|S¬Minutos|" & InfoMinuto & "|S"
             Ds_Retorno = ob_Ds.LlenaInfo_DataSet_String(Ds_Retorno, sSQL)
             iIndice = iIndice + 1
         End While
@@ -85,7 +86,8 @@ Public Class Cargar_Informacion
         Dim InfoHora, InfoAM_PM, InfoMinutos, InfoIndice As String
         sSQL = "Indice|I¬Descripcion|S"
         Ds_Retorno = ob_Ds.Crear_DataSet_String(sSQL)
-        iIndice = 1
+        ' Hours 00 to 23; midnight's index is 0, as is the prompt's.
+        iIndice = 0
         If sIngresarMensaje = True Then
             sSQL = "Indice|0|I¬Descripcion|" & sTexto & "|S"
             Ds_Retorno = ob_Ds.LlenaInfo_DataSet_String(Ds_Retorno, sSQL)
@@ -108,11 +110,12 @@ Public Class Cargar_Informacion
                 End If
                 InfoHora = FormateaConceroInicial(iIndice.ToString)
             Else
-                If iIndice > 12 Then
+                ' Midnight shows only with a title, as 12 AM; noon is 12 PM.
+                If iIndice > 12 Or iIndice = 0 Then
                     If bMostrarTitulo = True Then
-                        InfoAM_PM = " PM"
+                        InfoAM_PM = If(iIndice = 0, " AM", " PM")
 
-                        InfoHora = FormateaConceroInicial(CStr(iIndice - 12))
+                        InfoHora = FormateaConceroInicial(CStr(If(iIndice = 0, 12, iIndice - 12)))
                     Else
                         'Se le hace como que no existe en la lista
                         InfoAM_PM = ""
@@ -121,7 +124,7 @@ Public Class Cargar_Informacion
 
                 Else
                     If bMostrarTitulo = True Then
-                        InfoAM_PM = " AM"
+                        InfoAM_PM = If(iIndice = 12, " PM", " AM")
                     Else
                         'Quitar horas
                         InfoAM_PM = ""
@@ -163,11 +166,11 @@ Public Class Cargar_Informacion
                     End If
                     InfoHora = FormateaConceroInicial(iIndice.ToString)
                 Else
-                    If iIndice > 12 Then
+                    If iIndice > 12 Or iIndice = 0 Then
                         If bMostrarTitulo = True Then
-                            InfoAM_PM = " PM"
+                            InfoAM_PM = If(iIndice = 0, " AM", " PM")
 
-                            InfoHora = FormateaConceroInicial(CStr(iIndice - 12))
+                            InfoHora = FormateaConceroInicial(CStr(If(iIndice = 0, 12, iIndice - 12)))
                         Else
                             'Se le hace como que no existe en la lista
                             InfoAM_PM = ""
@@ -175,7 +178,7 @@ Public Class Cargar_Informacion
                         End If
                     Else
                         If bMostrarTitulo = True Then
-                            InfoAM_PM = " AM"
+                            InfoAM_PM = If(iIndice = 12, " PM", " AM")
                         Else
                             'Quitar horas
                             InfoAM_PM = ""
@@ -464,6 +467,8 @@ Public Class Cargar_Informacion
 
             InfoMes = ExtraeDescripcionMes(FechaMesIteracion.Month, iTipoFormatoMes)
             InfoID = FormateaConceroInicial(FechaMesIteracion.Month.ToString)
+            ' From 12 on a month would repeat, so the index carries the year too: 202403.
+            If iNumeroMeses >= 12 Then InfoID = FechaMesIteracion.Year.ToString & InfoID
 
             'ANIO ,MES
             sSQL = "Indice|" & InfoID & "|I¬Descripcion|" & InfoMes & sSimboloSeparacion & FechaMesIteracion.Year.ToString & "|S"
