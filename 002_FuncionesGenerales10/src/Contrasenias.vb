@@ -35,7 +35,8 @@ Public Class Contrasenias
             generador.GetBytes(bytes)
         End Using
         Dim dAleatorio As Double = (BitConverter.ToUInt64(bytes, 0) >> 11) / 9007199254740992.0
-        Return CInt(Math.Floor(CInt(min) + dAleatorio * (CInt(max) - CInt(min)))).ToString
+        ' Long holds ten digits and more; the + 1 lets max itself come out.
+        Return CLng(Math.Floor(min + dAleatorio * (max - min + 1))).ToString
 
     End Function
 

@@ -211,6 +211,9 @@ Public Class Encriptacion
 
         For iI = Len(sCadenaA) To 1 Step -3
             lAglne3 = Val(Mid(sCadenaA, iI - 2, 3)) + lAglne2
+            ' As text each group becomes one character, so a code over 255 wraps around;
+            ' DesEncripta adds the 256 back.
+            If Not ResultadoNumerico Then lAglne3 = lAglne3 Mod 256
             sCadenaE = Format(lAglne3, "000") & sCadenaE
             lAglne2 = ExtraeDigito(lAglne3)
         Next iI
@@ -273,6 +276,7 @@ Public Class Encriptacion
             End If
 
             lAglne4 = Val(Mid(sCadenaA, iI - 2, 3)) - lAglne3
+            If lAglne4 < 0 Then lAglne4 = lAglne4 + 256
             sEncriptada = Format(lAglne4, "000") & sEncriptada
             lAglne3 = ExtraeDigito(Val(Mid(sCadenaA, iI - 2, 3)))
         Next iI
@@ -423,7 +427,8 @@ nuevoCiclo:
             Return sContraseniaDefinitiva
 
         Catch ex As Exception
-            Return ex.Message
+            ' No password could be made, as with an empty base.
+            Return ""
 
         End Try
 
@@ -448,7 +453,8 @@ nuevoCiclo:
             If F_ObtieneValorAleatorio < iNumeroMaximoPermitido Then
                 Exit Do
             Else
-                If F_ObtieneValorAleatorio <= 0 Then Exit Do
+                ' No value from 1 up is below a maximum of 1 or less: none is drawn.
+                If iNumeroMaximoPermitido <= 1 Then Return 0
             End If
         Loop
 

@@ -89,7 +89,9 @@ Public Class EncriptacionURLWEB
         Encripta = ""
 
         For i As Integer = Len(AuxInformacion) To 1 Step -3
-            Extraer = Val(Mid(AuxInformacion, i - 2, 3)) + EncriptaDato
+            ' Each group becomes one character, so a code over 255 wraps around; DesEncripta
+            ' adds the 256 back.
+            Extraer = (Val(Mid(AuxInformacion, i - 2, 3)) + EncriptaDato) Mod 256
             Encripta = Format(Extraer, "000") & Encripta
             EncriptaDato = ExtraeDigito(Extraer)
         Next i
@@ -152,6 +154,7 @@ Public Class EncriptacionURLWEB
                 Exit For
             End If
             Valor = Val(Mid(AuxInformacion, i - 2, 3)) - ValorExt
+            If Valor < 0 Then Valor = Valor + 256
 
 
             Resultado = Format(Valor, "000") & Resultado

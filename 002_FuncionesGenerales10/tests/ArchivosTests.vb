@@ -35,6 +35,7 @@ Public Class ArchivosTests
             Assert.InRange(pin, 1000, 999999)
         Next
         Assert.Equal("ERROR", c.Obtener_PIN(6, 4))
+        Assert.Matches("^[1-9]\d{9}$", c.Obtener_PIN(10, 10))
     End Sub
 
 End Class

@@ -11,10 +11,13 @@ Public Class EncriptacionTests
 
     <Fact>
     Public Sub EncriptaMedio_IdaYVueltaNumericaYDeTexto()
-        For Each numerico As Boolean In {True, False}
-            Dim cifrado As String = e.Encripta_Medio("Hola Mundo", 1, numerico)
-            Assert.NotEqual("Hola Mundo", cifrado)
-            Assert.Equal("Hola Mundo", e.Encripta_Medio(cifrado, 2, numerico))
+        ' Four or more "ú" in a row always push a code past 255.
+        For Each texto As String In {"Hola Mundo", "menú úúúú"}
+            For Each numerico As Boolean In {True, False}
+                Dim cifrado As String = e.Encripta_Medio(texto, 1, numerico)
+                Assert.NotEqual(texto, cifrado)
+                Assert.Equal(texto, e.Encripta_Medio(cifrado, 2, numerico))
+            Next
         Next
         Assert.Equal("", e.Encripta_Medio("", 1, True))
     End Sub
@@ -47,6 +50,15 @@ Public Class EncriptacionTests
         Dim cifrado As String = u.EncriptarURL("id=5&x=y", 1)
         Assert.NotEqual("id=5&x=y", cifrado)
         Assert.Equal("id=5&x=y", u.EncriptarURL(cifrado, 2))
+        Assert.Equal("menú=úúúú", u.EncriptarURL(u.EncriptarURL("menú=úúúú", 1), 2))
+    End Sub
+
+    <Fact>
+    Public Sub GenerarContrasena_SoloLetrasYNumerosAunConBaseCortaOAcentuada()
+        For Each baseTexto As String In {"a", "úúúú", "Juan Perez 1980"}
+            Dim clave As String = e.F_GenerarContrasena(baseTexto, 8, False)
+            Assert.Matches("^[A-Z0-9]{1,8}$", clave)
+        Next
     End Sub
 
 End Class
