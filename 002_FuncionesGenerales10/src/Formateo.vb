@@ -58,8 +58,7 @@ Public Class Formateo
         str_Prefijo = ""
         ' With bl_MilitarToMediano, str_Hora needs at least four characters, or six with
         ' seconds. Otherwise Funcion_FormatoHora returns "-" or "Hora Erronea", which has no
-        ' colon. The split then gives one element, and reading element 1 raises out of this
-        ' method, which has no Try.
+        ' colon, and that text is returned as it is.
         str_HoraMediano = (Funcion_FormatoHora(str_Hora, bl_SiSegundos))
         '******************************************************************************
         '********************** CAMBIA DE MILITAR A MEDIANO ***************************
@@ -67,6 +66,7 @@ Public Class Formateo
         If bl_MilitarToMediano Then
             'Separa la Hora en Horas, Minutos y Segundos
             arr_Hora = str_HoraMediano.Split(":")
+            If arr_Hora.Length < 2 Then Return str_HoraMediano
             If arr_Hora.Length = 2 Then
                 str_Hh = arr_Hora(0)
                 str_Mm = arr_Hora(1)
@@ -110,9 +110,9 @@ Public Class Formateo
                 End Select
             End If
 
-            'Cambia de Militar a Mediano
-            If Val(str_Hh) > 12 Then
-                str_Hh = Val(str_Hh) - 12
+            'Cambia de Militar a Mediano; la hora 00 es las 12 AM
+            If Val(str_Hh) > 12 Or str_Hh = "00" Then
+                str_Hh = If(str_Hh = "00", 12, Val(str_Hh) - 12)
                 str_Hh = sFormateoXX(str_Hh)
                 ' An empty str_Ss means seconds were not requested, so the rebuilt time keeps
                 ' the shape of the input.
@@ -377,7 +377,8 @@ Public Class Formateo
             End If
 
             ' The output groups with "," and marks decimals with ".", whatever mark came in.
-            str_ExtremoIzquierda = str_ExtremoIzquierda.TrimStart(",")
+            ' A minus sign alone in the first group leaves "-,123,456": that comma goes too.
+            str_ExtremoIzquierda = str_ExtremoIzquierda.TrimStart(",").Replace("-,", "-")
 
             If arr_Porcentaje.Length = 2 Then
                 ' More than two decimals are cut, not rounded, to int_Digitos: "12,3456" with
@@ -492,7 +493,8 @@ Public Class Formateo
                 str_ExtremoIzquierda = str_Precio
             End If
 
-            str_ExtremoIzquierda = str_ExtremoIzquierda.TrimStart(",")
+            ' A minus sign alone in the first group leaves "-,123,456": that comma goes too.
+            str_ExtremoIzquierda = str_ExtremoIzquierda.TrimStart(",").Replace("-,", "-")
 
             If arr_Precio.Length = 2 Then
                 ' Decimals beyond two are cut to int_Digitos without rounding. An int_Digitos
@@ -597,7 +599,8 @@ Public Class Formateo
                 str_ExtremoIzquierda = str_Cantidad
             End If
 
-            str_ExtremoIzquierda = str_ExtremoIzquierda.TrimStart(",")
+            ' A minus sign alone in the first group leaves "-,123,456": that comma goes too.
+            str_ExtremoIzquierda = str_ExtremoIzquierda.TrimStart(",").Replace("-,", "-")
 
             If arr_Cantidad.Length = 2 Then
                 If arr_Cantidad(1).Length > 2 Then
@@ -1013,8 +1016,8 @@ Public Class Formateo
 
             ' When no "@@|" was seen, exactly two characters are left after the last
             ' three-character window, and they are appended here with "@" turned into a space.
-            ' With int_IndicadorFin = 1, the characters left over are not copied. An input
-            ' under two characters makes these Substring calls raise, and the exception
+            ' After a "@@|" (int_IndicadorFin = 1) none to two are left, appended the same way.
+            ' An input under two characters makes these Substring calls raise, and the exception
             ' message is returned as the result.
             If int_IndicadorFin = 0 Then
                 str_Caracter1 = (str_Cadena.Substring(int_Longitud, 1))
@@ -1032,7 +1035,9 @@ Public Class Formateo
                     str_SinCaracterSeparador &= str_Caracter2
                 End If
             ElseIf int_IndicadorFin = 1 Then
-
+                For Each chrResto As Char In str_Cadena.Substring(int_Longitud)
+                    If chrResto = "@" Then str_SinCaracterSeparador &= " " Else str_SinCaracterSeparador &= chrResto
+                Next
             End If
 
             Return str_SinCaracterSeparador
@@ -1223,10 +1228,9 @@ Public Class Formateo
     Public Function Redondea_Cantidad(ByVal str_Numero As String, ByVal int_Decimales As Integer) As String
         Dim str_Entero, str_Dec As String
         Dim int_Residuo, int_Contador, int_TamañoDecimal As Integer
-        ' This runs before the Try, so non-numeric text raises to the caller. Int rounds
-        ' toward negative infinity, so "-2.5" gives an integer part of "-3", not the "-2" in
-        ' the text.
-        str_Entero = CStr(Int(str_Numero))
+        ' This runs before the Try, so non-numeric text raises to the caller. Fix cuts toward
+        ' zero, so "-2.5" gives the integer part "-2" that the text holds.
+        str_Entero = CStr(Fix(str_Numero))
         Try
             ' The decimals are whatever follows the integer text plus one separator character.
             ' str_Numero must therefore be plain integer digits, one separator, then decimals:
@@ -1251,14 +1255,15 @@ Public Class Formateo
                 If Mid(str_Dec, int_Decimales + 1, 1) >= "5" Then
                     str_Dec = Left(str_Dec, int_Decimales)
                     int_TamañoDecimal = str_Dec.Length
-                    Dim int_Redondeo As Double = Convert.ToDouble(str_Dec)
+                    ' Val reads the empty text left with zero decimals as 0.
+                    Dim int_Redondeo As Double = Val(str_Dec)
                     int_Redondeo = int_Redondeo + 1
 
                     ' A carry out of the decimals shows as one extra digit. "12.996" with 2
                     ' gives 99 + 1 = 100, three digits, so the integer part goes to 13 and the
                     ' decimals become "00", giving "13.00".
                     If Len(CStr(int_Redondeo)) = int_Decimales + 1 Then
-                        str_Entero = CDbl(str_Entero) + 1
+                        str_Entero = CDbl(str_Entero) + If(Left(str_Numero, 1) = "-", -1, 1)
                     End If
                     str_Dec = Right(CStr(int_Redondeo), int_Decimales)
 
@@ -1423,9 +1428,10 @@ Public Class Formateo
             If sCadena.Length > iLongitudMaxima Then
                 ' The search runs back from index iLongitudMaxima inclusive, so the kept text
                 ' is at most iLongitudMaxima characters plus "...": "hola mundo feliz" with 8
-                ' gives "hola...". With no space in that range the index is -1, Substring
-                ' raises, and the message is returned.
+                ' gives "hola...". With no space in that range the text is cut at
+                ' iLongitudMaxima.
                 iPosiciOn = sCadena.LastIndexOf(" ", iLongitudMaxima)
+                If iPosiciOn < 0 Then iPosiciOn = iLongitudMaxima
                 Return (sCadena.Substring(0, iPosiciOn) & "...")
             Else
                 Return sCadena
@@ -1476,6 +1482,10 @@ Public Class Formateo
                             ' just past the piece is a space. Pieces therefore end before a
                             ' space, and the next piece starts with it.
                             If sTexto.Substring((iPosiInicio + iFinSubCadena), 1) = " " Then
+                                Exit While
+                            ElseIf iFinSubCadena = 1 Then
+                                ' No space to end the piece at: the word is cut at full width.
+                                iFinSubCadena = iTamanioSubCadena
                                 Exit While
                             Else
                                 iFinSubCadena = (iFinSubCadena - 1)
@@ -1539,6 +1549,10 @@ Public Class Formateo
                         If (iPosiInicio + iFinSubCadena) < sTexto.Length Then
                             If sTexto.Substring((iPosiInicio + iFinSubCadena), 1) = " " Then
                                 Exit While
+                            ElseIf iFinSubCadena = 1 Then
+                                ' No space to end the piece at: the word is cut at full width.
+                                iFinSubCadena = iTamanioSubCadena
+                                Exit While
                             Else
                                 iFinSubCadena = (iFinSubCadena - 1)
                             End If
@@ -1591,7 +1605,8 @@ Public Class Formateo
 
         While True
             iPosicion = sCadenaCompleta.IndexOf(sSubCadena, iPosicion)
-            If iPosicion < 0 Then
+            ' An empty sSubCadena is never counted as found.
+            If iPosicion < 0 Or sSubCadena = "" Then
                 Exit While
             Else
                 bEncontrada = True
@@ -1623,8 +1638,7 @@ Public Class Formateo
                 End If
             End If
             ' Skipping the match length makes matches non-overlapping: "aa" in "aaa" counts
-            ' once. sSubCadena must not be empty, or IndexOf keeps returning the same position
-            ' and iPosicion never moves.
+            ' once.
             iPosicion = (iPosicion + sSubCadena.Length)
         End While
 
