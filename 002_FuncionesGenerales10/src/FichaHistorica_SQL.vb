@@ -13,14 +13,15 @@ Public Class FichaHistorica_SQL
     Public FG_Validaciones As New Validaciones
 #Region "FICHA"
     ''' <summary>
-    ''' Creates the header, then stores sTexto in 50-character pieces under it. Returns the header
-    ''' insert's result, which is the new ID or error text. A Nothing sTexto throws at
-    ''' sTexto.Length.
+    ''' Creates the header, then stores sTexto in 50-character pieces under it. Returns the new ID,
+    ''' or the error text of the header or of the first piece that fails. A Nothing sTexto throws
+    ''' at sTexto.Length.
     ''' </summary>
     Public Function F_IngresarFicha(ByVal sTexto As String, ByVal sUsuario As String, ByVal sCadena_Conexion As String) As String
         Dim contador_ini As Integer
         Dim contador_fin As Integer
         Dim sID_FechaHistorica As String = F_SET_INSERT_TBL_FICHAHISTORICA(sUsuario, sCadena_Conexion)
+        If Not IsNumeric(sID_FechaHistorica) Then Return sID_FechaHistorica
         contador_ini = 0
         contador_fin = 50
         Dim sinvalor As String
@@ -28,23 +29,28 @@ Public Class FichaHistorica_SQL
         ' 50-100 and leaves contador_ini at 100.
         While contador_fin <= sTexto.Length
             sinvalor = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_FechaHistorica, sTexto.Substring(contador_ini, contador_fin - contador_ini), sUsuario, sCadena_Conexion)
+            If Not IsNumeric(sinvalor) Then Return sinvalor
             contador_ini = contador_fin
             contador_fin = contador_ini + 50
         End While
         ' Writes the remainder, 100-120 in the 120-character case. When the length is an exact
-        ' multiple of 50, or sTexto is empty, this piece is "" and the detail validator rejects
-        ' it, so no row is written.
-        sinvalor = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_FechaHistorica, sTexto.Substring(contador_ini, sTexto.Length - contador_ini), sUsuario, sCadena_Conexion)
+        ' multiple of 50, or sTexto is empty, there is no remainder to write.
+        If contador_ini < sTexto.Length Then
+            sinvalor = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_FechaHistorica, sTexto.Substring(contador_ini, sTexto.Length - contador_ini), sUsuario, sCadena_Conexion)
+            If Not IsNumeric(sinvalor) Then Return sinvalor
+        End If
         Return sID_FechaHistorica
     End Function
 
     ''' <summary>
     ''' Replaces all detail rows of sID_Ficha with sTexto, using the same 50-character split as
-    ''' F_IngresarFicha. The header row is not touched, and sID_Ficha is returned unchanged.
+    ''' F_IngresarFicha. The header row is not touched, and sID_Ficha is returned unchanged. When a
+    ''' new piece fails, the old pieces are written back and that piece's error text is returned.
     ''' </summary>
     Public Function F_ActualizarFicha(ByVal sID_Ficha As String, ByVal sTexto As String, ByVal sUsuario As String, ByVal sCadena_Conexion As String) As String
         Dim contador_ini As Integer
         Dim contador_fin As Integer
+        Dim dsAnterior As DataSet = F_GET_TBL_FICHAHISTORICADET("T", sID_Ficha, "T", "T", sCadena_Conexion)
         ' The old pieces must be deleted before the new ones are inserted. Otherwise the stored
         ' text would be the old pieces followed by the new ones.
         F_SET_DELETE_TBL_FICHAHISTORICADET(sID_Ficha, sCadena_Conexion)
@@ -53,11 +59,29 @@ Public Class FichaHistorica_SQL
         Dim sinvalor As String
         While contador_fin <= sTexto.Length
             sinvalor = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_Ficha, sTexto.Substring(contador_ini, contador_fin - contador_ini), sUsuario, sCadena_Conexion)
+            If Not IsNumeric(sinvalor) Then Return F_RestaurarDetalle(sID_Ficha, dsAnterior, sinvalor, sCadena_Conexion)
             contador_ini = contador_fin
             contador_fin = contador_ini + 50
         End While
-        sinvalor = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_Ficha, sTexto.Substring(contador_ini, sTexto.Length - contador_ini), sUsuario, sCadena_Conexion)
+        If contador_ini < sTexto.Length Then
+            sinvalor = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_Ficha, sTexto.Substring(contador_ini, sTexto.Length - contador_ini), sUsuario, sCadena_Conexion)
+            If Not IsNumeric(sinvalor) Then Return F_RestaurarDetalle(sID_Ficha, dsAnterior, sinvalor, sCadena_Conexion)
+        End If
         Return sID_Ficha
+    End Function
+
+    ''' <summary>
+    ''' After a failed update: deletes the pieces written so far, writes the old detail rows back
+    ''' with their own users, and returns the failure text.
+    ''' </summary>
+    Private Function F_RestaurarDetalle(ByVal sID_Ficha As String, ByVal dsAnterior As DataSet, ByVal sFallo As String, ByVal sCadena_Conexion As String) As String
+        F_SET_DELETE_TBL_FICHAHISTORICADET(sID_Ficha, sCadena_Conexion)
+        If FG_Validaciones.VerificaExistenciaCampo(dsAnterior, 0, "DETALLE") Then
+            For Each fila As DataRow In dsAnterior.Tables(0).Rows
+                F_SET_INSERT_TBL_FICHAHISTORICADET(sID_Ficha, fila("DETALLE"), fila("USUARIOREGISTRO"), sCadena_Conexion)
+            Next
+        End If
+        Return sFallo
     End Function
 
     ''' <summary>
@@ -72,9 +96,8 @@ Public Class FichaHistorica_SQL
         Dim contador As Integer = 0
         Dim sResultado As String = ""
         While contador < sFicha.Tables(0).Rows.Count
-            ' Trim drops spaces at both ends of each piece. A space that fell at a 50-character
-            ' boundary therefore does not come back in the joined text.
-            sResultado = sResultado & Trim(sFicha.Tables(0).Rows(contador).Item("DETALLE"))
+            ' Each piece is joined as stored, so a space at a 50-character boundary stays.
+            sResultado = sResultado & sFicha.Tables(0).Rows(contador).Item("DETALLE")
             contador = contador + 1
         End While
         Return sResultado
@@ -133,6 +156,7 @@ Public Class FichaHistorica_SQL
                 myID = myNewId
                 Return myID
             Catch ex As Exception
+                myCnn2.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try
@@ -313,6 +337,7 @@ Public Class FichaHistorica_SQL
                 myID = myNewId
                 Return myID
             Catch ex As Exception
+                myCnn2.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try
@@ -373,9 +398,8 @@ Public Class FichaHistorica_SQL
 
     Private Function Validar_Datos_Insert_TBL_FICHAHISTORICADET(ByVal pID_FICHAHISTORICA As String, ByVal pDETALLE As String, ByVal pUSUARIOREGISTRO As String) As Boolean
         If (pID_FICHAHISTORICA <> "") And (pDETALLE <> "") And (pUSUARIOREGISTRO <> "") Then
-            ' A piece whose trimmed text is numeric, for example 50 digits from the middle of the
-            ' text, fails here and is not written. The same applies to the empty tail piece.
-            If ((IsNumeric(Trim(pID_FICHAHISTORICA)) = True) Or (pID_FICHAHISTORICA = "T")) And ((IsNumeric(Trim(pDETALLE)) = False) Or (pDETALLE = "T")) And ((IsNumeric(Trim(pUSUARIOREGISTRO)) = False) Or (pUSUARIOREGISTRO = "T")) Then
+            ' A piece is any non-empty text, digits included: it is part of the stored text.
+            If ((IsNumeric(Trim(pID_FICHAHISTORICA)) = True) Or (pID_FICHAHISTORICA = "T")) And ((IsNumeric(Trim(pUSUARIOREGISTRO)) = False) Or (pUSUARIOREGISTRO = "T")) Then
                 Return True
             Else
                 Return False
@@ -386,12 +410,12 @@ Public Class FichaHistorica_SQL
     End Function
 
     ''' <summary>
-    ''' Combines the detail rules: IDs and status must be numeric or "T", and detail and user must
-    ''' be non-numeric or "T". All five values must be non-empty.
+    ''' Combines the detail rules: IDs and status must be numeric or "T", and the user must be
+    ''' non-numeric or "T". All five values must be non-empty.
     ''' </summary>
     Private Function Validar_Datos_Update_TBL_FICHAHISTORICADET(ByVal pID_FICHAHISTORICADET As String, ByVal pID_FICHAHISTORICA As String, ByVal pDETALLE As String, ByVal pUSUARIOREGISTRO As String, ByVal pSTATUS As String) As Boolean
         If (pID_FICHAHISTORICADET <> "") And (pID_FICHAHISTORICA <> "") And (pDETALLE <> "") And (pUSUARIOREGISTRO <> "") And (pSTATUS <> "") Then
-            If ((IsNumeric(Trim(pID_FICHAHISTORICADET)) = True) Or (pID_FICHAHISTORICADET = "T")) And ((IsNumeric(Trim(pID_FICHAHISTORICA)) = True) Or (pID_FICHAHISTORICA = "T")) And ((IsNumeric(Trim(pDETALLE)) = False) Or (pDETALLE = "T")) And ((IsNumeric(Trim(pUSUARIOREGISTRO)) = False) Or (pUSUARIOREGISTRO = "T")) And ((IsNumeric(Trim(pSTATUS)) = True) Or (pSTATUS = "T")) Then
+            If ((IsNumeric(Trim(pID_FICHAHISTORICADET)) = True) Or (pID_FICHAHISTORICADET = "T")) And ((IsNumeric(Trim(pID_FICHAHISTORICA)) = True) Or (pID_FICHAHISTORICA = "T")) And ((IsNumeric(Trim(pUSUARIOREGISTRO)) = False) Or (pUSUARIOREGISTRO = "T")) And ((IsNumeric(Trim(pSTATUS)) = True) Or (pSTATUS = "T")) Then
                 Return True
             Else
                 Return False

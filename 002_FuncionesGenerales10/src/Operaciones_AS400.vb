@@ -1,7 +1,8 @@
 Option Explicit On
 Imports System.Data.OleDb
 ''' <summary>
-''' Neither method catches errors; connection and query exceptions reach the caller.
+''' Neither method catches errors; connection and query exceptions reach the caller, with the
+''' connection closed.
 ''' </summary>
 Public Class Operaciones_AS400
 
@@ -14,8 +15,11 @@ Public Class Operaciones_AS400
         cn.Open()
         Dim cmd As New OleDbCommand(strSql, cn)
         ' The affected row count is discarded.
-        cmd.ExecuteNonQuery()
-        cn.Close()
+        Try
+            cmd.ExecuteNonQuery()
+        Finally
+            cn.Close()
+        End Try
     End Sub
 
     '---------------------------------------------------------------------------------------------------

@@ -55,8 +55,9 @@ Public Class Operaciones_SQL
             Return mDS
 
         Catch ex As Exception
-            ' On any failure the caller gets an error DataSet with code "0" and the exception
-            ' message.
+            ' On any failure the connection is closed and the caller gets an error DataSet with
+            ' code "0" and the exception message.
+            cnBD.Close()
             Return (oValidaciones.CreaDataSetError("0", ex.Message.ToString))
         End Try
 
@@ -108,6 +109,7 @@ Public Class Operaciones_SQL
             mDS = oValidaciones.CreaDataSetError("1", mResultado.ToString)
 
         Catch ex As Exception
+            cnBD.Close()
             mDS = oValidaciones.CreaDataSetError("0", ex.Message)
         End Try
 

@@ -17,6 +17,22 @@ Public Class SqlTests
     End Sub
 
     <Fact>
+    Public Sub FichaHistorica_GuardaEspaciosEnLosCortesYPiezasNumericas()
+        Dim ficha As New FichaHistorica_SQL
+        Dim texto As String = New String("a"c, 49) & " " & New String("b"c, 49) & " " & New String("7"c, 50) & " fin"
+        Dim id As String = ficha.F_IngresarFicha(texto, "usuario", conexion)
+        Assert.Equal(texto, ficha.F_ObtenerFichaDetalle(id, conexion))
+    End Sub
+
+    <Fact>
+    Public Sub FichaHistorica_UnaActualizacionFallidaConservaElTextoAnterior()
+        Dim ficha As New FichaHistorica_SQL
+        Dim id As String = ficha.F_IngresarFicha("texto anterior", "usuario", conexion)
+        Assert.Equal("Tipo de Dato Incorrecto", ficha.F_ActualizarFicha(id, "texto nuevo", "123", conexion))
+        Assert.Equal("texto anterior", ficha.F_ObtenerFichaDetalle(id, conexion))
+    End Sub
+
+    <Fact>
     Public Sub FichaHistorica_RechazaUsuarioNumericoEIdInvalido()
         Dim ficha As New FichaHistorica_SQL
         Assert.Equal("Tipo de Dato Incorrecto", ficha.F_IngresarFicha("texto", "123", conexion))
