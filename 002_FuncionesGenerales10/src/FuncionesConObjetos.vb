@@ -24,7 +24,7 @@ Public Class FuncionesConObjetos
             var_Tabla = str_Tabla
         End If
 
-        If objValidaciones.ExisteInfoEnDATASET(ds_General, CType(var_Tabla, Integer)) Then
+        If objValidaciones.ExisteInfoEnDATASET(ds_General, var_Tabla) Then
 
             'Tomamos los datos de la tabla señalada, Cargamos un
             'DataView para poder trabajar con el
@@ -40,8 +40,8 @@ Public Class FuncionesConObjetos
                 '***Hacemos las validaciones necesarias para poder hacer la búsqueda
                 '   validando el tipo de datos
                 Select Case (str_TipoDato)
-                    ' Any other column type matches no Case, so the raw search text itself becomes
-                    ' the RowFilter expression.
+                    ' Any other column type, such as Boolean or Int64, is compared for equality
+                    ' with the value as a quoted literal, which the filter converts to its type.
                     Case "Decimal", "Int32", "Int16"
                         'Si no es un valor númerico el que hay que buscar retorna
                         If (Not IsNumeric(str_ValorBuscar)) Then
@@ -78,6 +78,8 @@ Public Class FuncionesConObjetos
                             ' the filter engine.
                             str_ValorBuscar = str_CampoBuscar & " = '" & str_ValorBuscar & "'"
                         End If
+                    Case Else
+                        str_ValorBuscar = str_CampoBuscar & " = '" & str_ValorBuscar.Replace("'", "''") & "'"
                 End Select
             End If
 
@@ -121,7 +123,7 @@ Public Class FuncionesConObjetos
             var_Tabla = str_Tabla
         End If
 
-        If objValidaciones.ExisteInfoEnDATASET(ds_General, CType(var_Tabla, Integer)) Then
+        If objValidaciones.ExisteInfoEnDATASET(ds_General, var_Tabla) Then
             'Tomamos los datos de la tabla señalada, Cargamos un
             'DataView para poder trabajar con el
             dv_Datos = ds_General.Tables.Item(var_Tabla).DefaultView
@@ -165,6 +167,8 @@ Public Class FuncionesConObjetos
                         Else
                             str_ValorBuscar = str_CampoBuscar & " = '" & str_ValorBuscar & "'"
                         End If
+                    Case Else
+                        str_ValorBuscar = str_CampoBuscar & " = '" & str_ValorBuscar.Replace("'", "''") & "'"
                 End Select
             End If
 
@@ -226,7 +230,7 @@ Public Class FuncionesConObjetos
             var_Tabla = str_Tabla
         End If
 
-        If objValidaciones.ExisteInfoEnDATASET(ds_General, CType(var_Tabla, Integer)) Then
+        If objValidaciones.ExisteInfoEnDATASET(ds_General, var_Tabla) Then
             'Tomamos los datos de la tabla señalada, Cargamos un
             'DataView para poder trabajar con el
             dv_Datos = ds_General.Tables.Item(var_Tabla).DefaultView
@@ -246,27 +250,28 @@ Public Class FuncionesConObjetos
                 '***Hacemos las validaciones necesarias para poder hacer la búsqueda
                 '   validando el tipo de datos
                 Select Case (str_TipoDato)
-                    ' This branch overwrites str_ValorBuscar, so fields listed after a numeric
-                    ' field see the stripped value. For example, "1,500.75" is searched as "1500"
-                    ' in later String fields.
+                    ' This branch strips a copy of the value, so fields listed after a numeric
+                    ' field still search the text as typed. For example, "1,500.75" is searched
+                    ' as "1500" here only.
                     Case "Decimal", "Int32", "Double"
                         'Si no es un valor númerico no se busca en este campo
                         If IsNumeric(str_ValorBuscar) Then
+                            Dim str_ValorNumerico As String = str_ValorBuscar
                             'OJO: Se puede tener asumir que no se aceptan DECIMALES EN LAS  
                             '   validaciones para la búsquedas. En flujo... estó es asi, entonces 
                             '   se transforma el valor a buscar (y en el imput)cuando el que se esá buscando es un decimal,      
                             '   se deja en INTEGER y se agrega un Separador de miles que se cargó en el evento load
                             '   Igual hay que controlar q no lo haga coon todos los decimales, solo con los del flujo   ***
 
-                            Dim arrayPuntoDecimal() As String = str_ValorBuscar.Split(".")
-                            If arrayPuntoDecimal.Length > 0 Then str_ValorBuscar = arrayPuntoDecimal(0)
+                            Dim arrayPuntoDecimal() As String = str_ValorNumerico.Split(".")
+                            If arrayPuntoDecimal.Length > 0 Then str_ValorNumerico = arrayPuntoDecimal(0)
 
-                            str_ValorBuscar = str_ValorBuscar.Replace(",", "")
-                            str_ValorBuscar = str_ValorBuscar.Replace(".", "")
-                            str_ValorBuscar = str_ValorBuscar.Replace("$", "")
+                            str_ValorNumerico = str_ValorNumerico.Replace(",", "")
+                            str_ValorNumerico = str_ValorNumerico.Replace(".", "")
+                            str_ValorNumerico = str_ValorNumerico.Replace("$", "")
 
 
-                            str_filtroInformacion = str_filtroInformacion & str_filtroSeparador & arrayCampos(countCampos) & " = " & str_ValorBuscar
+                            str_filtroInformacion = str_filtroInformacion & str_filtroSeparador & arrayCampos(countCampos) & " = " & str_ValorNumerico
                             str_filtroSeparador = " OR "
                         End If
                     Case "String"
@@ -320,7 +325,7 @@ Public Class FuncionesConObjetos
             var_Tabla = str_Tabla
         End If
 
-        If objValidaciones.ExisteInfoEnDATASET(ds_General, CType(var_Tabla, Integer)) Then
+        If objValidaciones.ExisteInfoEnDATASET(ds_General, var_Tabla) Then
             'Tomamos los datos de la tabla señalada, Cargamos un
             'DataView para poder trabajar con el
             dv_Datos = ds_General.Tables.Item(var_Tabla).DefaultView
@@ -365,6 +370,8 @@ Public Class FuncionesConObjetos
                         Else
                             str_ValorBuscar = str_CampoBuscar & " = '" & str_ValorBuscar & "'"
                         End If
+                    Case Else
+                        str_ValorBuscar = str_CampoBuscar & " = '" & str_ValorBuscar.Replace("'", "''") & "'"
                 End Select
             End If
 

@@ -105,11 +105,11 @@ Public Class OperacionDataSet
 
             End If
 
-            ' If any step throws, the exception is swallowed and the function returns Nothing
-            ' instead of the DataSet.
+            ' If any step throws, such as a filter on an unknown column, the exception reaches
+            ' the caller.
             ImportarSeleccionadosDeDataSet = Ds_General
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 

@@ -38,6 +38,9 @@ Public Class DataSetTests
         Assert.Equal(1, f.BuscarInformacionDataSet(Datos(), "1", "250.75", "Precio").Tables(0).Rows.Count)
         Assert.Equal(4, f.BuscarInformacionDataSet(Datos(), "1", "x", "--Todos--").Tables(0).Rows.Count)
         Assert.Equal("No hay Datos", f.BuscarInformacionDataSet(Datos(), "5", "x", "Modelo"))
+        ' The table by name, and a Boolean column compared with the value.
+        Assert.Equal(2, f.BuscarInformacionDataSet(Datos(), "Autos", "Ver", "Modelo").Tables(0).Rows.Count)
+        Assert.Equal(3, f.BuscarInformacionDataSet(Datos(), "1", "True", "Activo").Tables(0).Rows.Count)
     End Sub
 
     <Fact>
@@ -54,6 +57,7 @@ Public Class DataSetTests
         Assert.True(f.Verifica_ExistenciaInformacionDataSet(Datos(), "1", "March", "Modelo"))
         Assert.False(f.Verifica_ExistenciaInformacionDataSet(Datos(), "1", "Sentra", "Modelo"))
         Assert.False(f.Verifica_ExistenciaInformacionDataSet(Datos(), "5", "March", "Modelo"))
+        Assert.True(f.Verifica_ExistenciaInformacionDataSet(Datos(), "Autos", "March", "Modelo"))
     End Sub
 
     <Fact, Trait("Controles", "WebForms")>
@@ -70,6 +74,7 @@ Public Class DataSetTests
         Assert.Equal(0, o.LimpiarDataSet(Datos(), 0).Tables(0).Rows.Count)
         Dim ds As DataSet = o.ImportarSeleccionadosDeDataSet(Datos(), "Autos", "True", "Activo")
         Assert.Equal(3, ds.Tables("Autos").Rows.Count)
+        Assert.ThrowsAny(Of Exception)(Function() o.ImportarSeleccionadosDeDataSet(Datos(), "Autos", "True", "Vendido"))
     End Sub
 
     <Fact>
