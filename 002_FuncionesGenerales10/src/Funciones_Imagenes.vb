@@ -100,7 +100,9 @@ Public Class Funciones_Imagenes
             My.Computer.Network.DownloadFile(sURL_Archivo, sRuta_Guardar & "\" & sNombreArchivo)
 
             If bComprimir_Solo_Imagen = True Then
-                Reducir_imagen(sRuta_Guardar, sNombreArchivo, sRuta_Guardar, "XX_" & sNombreArchivo)
+                ' A failed compression keeps the downloaded original and returns its "0|..." text.
+                sResultado = Reducir_imagen(sRuta_Guardar, sNombreArchivo, sRuta_Guardar, "XX_" & sNombreArchivo)
+                If Not sResultado.StartsWith("1|") Then Return sResultado
                 File.Delete(sRuta_Guardar & "\" & sNombreArchivo)
                 ' File.Copy without overwrite throws if the target exists, so the original must be
                 ' deleted before the compressed "XX_" copy is put in its place, e.g. "XX_foto.jpg"

@@ -51,11 +51,16 @@ Public Class ImagenesTests
         dominio.SetData("carpeta", carpeta)
         dominio.DoCallBack(AddressOf ReducirEnEsteDominio)
         Assert.StartsWith("0|Error Compresión: ", CStr(dominio.GetData("resultado")))
+        ' A download that can't be compressed reports it and keeps the original.
+        Assert.StartsWith("0|Error Compresión: ", CStr(dominio.GetData("descarga")))
+        Assert.Equal(File.ReadAllBytes(Path.Combine(carpeta, "origen.png")), File.ReadAllBytes(Path.Combine(carpeta, "bajada.png")))
     End Sub
 
     Private Shared Sub ReducirEnEsteDominio()
         Dim carpeta As String = CStr(AppDomain.CurrentDomain.GetData("carpeta"))
-        AppDomain.CurrentDomain.SetData("resultado", New Funciones_Imagenes().Reducir_imagen(carpeta, "origen.png", carpeta, "chica.png"))
+        Dim f As New Funciones_Imagenes
+        AppDomain.CurrentDomain.SetData("resultado", f.Reducir_imagen(carpeta, "origen.png", carpeta, "chica.png"))
+        AppDomain.CurrentDomain.SetData("descarga", f.Descargar_Archivo(New Uri(Path.Combine(carpeta, "origen.png")).AbsoluteUri, carpeta, "bajada.png", True))
     End Sub
 
     <Fact>
