@@ -121,9 +121,6 @@ namespace AdminEvtatoMagento.Controllers.Autos
             }
             catch (Exception exe)
             {
-                ErrorEntidad enError = new ErrorEntidad();
-                enError.ID = exe.HResult;
-                enError.Descripcion = exe.Message;
                 // On failure, slot 0 carries the exception message and the other three slots stay
                 // null. Callers must read slot 0 to tell a URL from an error text.
                 pImgUrl[0] = exe.Message;

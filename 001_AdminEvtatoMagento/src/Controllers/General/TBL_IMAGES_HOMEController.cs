@@ -59,7 +59,6 @@ namespace AdminEvtatoMagento.Controllers.General
         public string INSERT_TBL_IMAGES_HOME([FromBody] JObject datosInsertado)
         {
             ParametrosTBL_IMAGES_HOMEEntidad pParametrosTBL_IMAGES_HOME = JsonConvert.DeserializeObject<ParametrosTBL_IMAGES_HOMEEntidad>(datosInsertado.ToString());
-            SalidaParametrosTBL_IMAGES_HOMEEntidad rdrParametrosTBL_IMAGES_HOME = new SalidaParametrosTBL_IMAGES_HOMEEntidad();
             string vID_IMAGE_HOME = string.Empty;
             
 

@@ -70,7 +70,6 @@ namespace AdminEvtatoMagento.Controllers.General
         public string INSERT_TBL_PROMOCIONES_DEL_MES([FromBody] JObject datosInsertado)
         {
             ParametrosTBL_PROMOCIONES_DEL_MESEntidad pParametrosTBL_PROMOCIONES_DEL_MES = JsonConvert.DeserializeObject<ParametrosTBL_PROMOCIONES_DEL_MESEntidad>(datosInsertado.ToString());
-            SalidaTBL_PROMOCIONES_DEL_MESEntidad rdrParametrosTBL_PROMOCIONES_DEL_MES = new SalidaTBL_PROMOCIONES_DEL_MESEntidad();
             string vIdPromo = string.Empty;
             
 

@@ -60,7 +60,6 @@ namespace AdminEvtatoMagento.Controllers.General
         public string INSERT_TBL_VENTAJAS_BENEFICIOS([FromBody] JObject datosInsertado)
         {
             SalidaParametrosTBL_VENTAJAS_BENEFICIOSEntidad pParametrosTBL_VENTAJAS_BENEFICIOS = JsonConvert.DeserializeObject<SalidaParametrosTBL_VENTAJAS_BENEFICIOSEntidad>(datosInsertado.ToString());
-            SalidaParametrosTBL_VENTAJAS_BENEFICIOSEntidad rdrParametrosTBL_VENTAJAS_BENEFICIOS = new SalidaParametrosTBL_VENTAJAS_BENEFICIOSEntidad();
             string vID_VENBEN = string.Empty;
             
 
