@@ -317,7 +317,6 @@ Public Class Formateo
         Dim int_Bloque As Integer
         Dim arr_Porcentaje() As String
         Dim str_ExtremoIzquierda As String
-        Dim post As Double
 
         Try
             ' A comma anywhere past the first character is taken as the decimal mark;
@@ -339,8 +338,7 @@ Public Class Formateo
             ' mod 3 leading characters. "1234567" has length 7, so 2 full blocks follow a
             ' residue of 1: "1", "234", "567", joined as "1,234,567". The array has int_Bloque
             ' + 1 slots because the declared bound is the upper index.
-            post = (int_Longitud / 3)
-            int_Bloque = System.Math.Floor(post)
+            int_Bloque = System.Math.Floor(int_Longitud / 3)
 
             Dim str_Porcentaje2(int_Bloque) As String
             int_Residuo = int_Longitud - (int_Bloque * 3)
@@ -444,7 +442,6 @@ Public Class Formateo
         Dim int_Bloque As Integer
         Dim arr_Precio() As String
         Dim str_ExtremoIzquierda As String
-        Dim post As Double
 
         Try
             ' Parsing, grouping and decimal rules are the same as in FormatoPorcentaje. "$ "
@@ -460,8 +457,7 @@ Public Class Formateo
             str_Precio = arr_Precio(0)
             int_Longitud = str_Precio.Length
 
-            post = (int_Longitud / 3)
-            int_Bloque = System.Math.Floor(post)
+            int_Bloque = System.Math.Floor(int_Longitud / 3)
 
             Dim str_Precio2(int_Bloque) As String
             int_Residuo = int_Longitud - (int_Bloque * 3)
@@ -556,7 +552,6 @@ Public Class Formateo
         Dim int_Bloque As Integer
         Dim arr_Cantidad() As String
         Dim str_ExtremoIzquierda As String
-        Dim post As Double
         Try
             int_PuntoDecimal = str_Cantidad.IndexOf(",")
 
@@ -571,8 +566,7 @@ Public Class Formateo
             str_Cantidad = arr_Cantidad(0)
             int_Longitud = str_Cantidad.Length
 
-            post = (int_Longitud / 3)
-            int_Bloque = System.Math.Floor(post)
+            int_Bloque = System.Math.Floor(int_Longitud / 3)
 
             Dim str_Cantidad2(int_Bloque) As String
             int_Residuo = int_Longitud - (int_Bloque * 3)
@@ -602,18 +596,6 @@ Public Class Formateo
             ' A minus sign alone in the first group leaves "-,123,456": that comma goes too.
             str_ExtremoIzquierda = str_ExtremoIzquierda.TrimStart(",").Replace("-,", "-")
 
-            If arr_Cantidad.Length = 2 Then
-                If arr_Cantidad(1).Length > 2 Then
-                    str_ExtremoIzquierda = str_ExtremoIzquierda
-                Else
-                    str_ExtremoIzquierda = str_ExtremoIzquierda
-
-                End If
-            Else
-                str_ExtremoIzquierda = str_ExtremoIzquierda
-
-            End If
-
             Return str_ExtremoIzquierda
 
         Catch ex As Exception
@@ -630,8 +612,8 @@ Public Class Formateo
     Public Function Cadena_to_Deletreo(ByVal str_Cadena As String) As String
         ' This runs before the Try, so a Nothing input raises to the caller.
         str_Cadena = str_Cadena.ToUpper
-        Dim int_Longitud As Double
-        Dim int_ContadorLetras As Double
+        Dim int_Longitud As Integer
+        Dim int_ContadorLetras As Integer
         Dim str_Letra As String
         Dim str_Deletreada As String = ""
         Dim str_Palabra As String
@@ -694,7 +676,7 @@ Public Class Formateo
     Public Function Formato_Fecha_BaseDatos(ByVal str_Fecha As String) As String
 
         Try
-            Dim str_Yy, str_Mm, str_Dd, str_Mes As String
+            Dim str_Yy, str_Mm, str_Dd As String
             Dim int_Longitud As Integer
 
             int_Longitud = str_Fecha.Length
@@ -726,7 +708,6 @@ Public Class Formateo
                     End If
                     'Asigna Valor Relativo de la Cadena y el Separador Final (Int_PosInicio + 1)
                     'controlando que, a su vez, no lo encuentre antes del Valor Relativo
-                    int_PosicionFin = int_PosicionInicio + 1
                     int_PosicionFin = (InStr((int_PosicionInicio + 1), str_Fecha, "/"))
                     'En caso que el Separador sea -
                     If int_PosicionFin = 0 Then
@@ -775,11 +756,7 @@ Public Class Formateo
                 Else
                     ' Under 10 characters, empty included, the answer is always "Fecha
                     ' Incorrecta".
-                    If str_Fecha = "" Then
-                        Return ("Fecha Incorrecta")
-                    Else
-                        Return ("Fecha Incorrecta")
-                    End If
+                    Return ("Fecha Incorrecta")
                 End If
             End If
 
@@ -797,36 +774,36 @@ Public Class Formateo
         ' On any failure, a Nothing input for one, the exception message is returned as if it
         ' were the result.
         Try
-            Dim str_Caracter, str_Test As String
+            Dim str_Caracter, str_Titulo As String
             Dim int_Ubicacion As Integer
 
             ' The whole text is lowercased first, so "JUAN PEREZ" gives "Juan Perez". Only a
             ' space starts a new word, so "ana-maria" gives "Ana-maria".
-            str_Test = str_Cadena.ToUpper
-            str_Test = str_Test.ToLower()
-            str_Caracter = (Mid(str_Test, 1, 1))
+            str_Titulo = str_Cadena.ToUpper
+            str_Titulo = str_Titulo.ToLower()
+            str_Caracter = (Mid(str_Titulo, 1, 1))
 
             If str_Cadena.Length = 0 Then
                 Return str_Cadena
             Else
-                str_Test = (str_Caracter.ToUpper() & (Mid(str_Test, 2, (Len(str_Test) - 1))))
+                str_Titulo = (str_Caracter.ToUpper() & (Mid(str_Titulo, 2, (Len(str_Titulo) - 1))))
                 int_Ubicacion = 1
                 ' The loop leaves through the Return once InStr finds no further space.
                 Do
-                    int_Ubicacion = InStr(int_Ubicacion, str_Test, " ")
+                    int_Ubicacion = InStr(int_Ubicacion, str_Titulo, " ")
                     If int_Ubicacion > 0 Then
-                        str_Caracter = Mid(str_Test, int_Ubicacion + 1, 1)
+                        str_Caracter = Mid(str_Titulo, int_Ubicacion + 1, 1)
                         ' Mid clamps a length past the end, so the long count here just takes
                         ' the rest of the string.
-                        str_Test = Mid(str_Test, 1, int_Ubicacion) & str_Caracter.ToUpper() & Mid(str_Test, int_Ubicacion + 2, Len(str_Test) - int_Ubicacion + 2)
+                        str_Titulo = Mid(str_Titulo, 1, int_Ubicacion) & str_Caracter.ToUpper() & Mid(str_Titulo, int_Ubicacion + 2, Len(str_Titulo) - int_Ubicacion + 2)
                     Else
-                        Return (str_Test)
+                        Return (str_Titulo)
                     End If
                     int_Ubicacion = int_Ubicacion + 1
                 Loop Until int_Ubicacion <= 0
             End If
 
-            Return (str_Test)
+            Return (str_Titulo)
         Catch bc_Exception As Exception
             Return bc_Exception.Message
         End Try
@@ -956,24 +933,23 @@ Public Class Formateo
     ''' <remarks></remarks>
     Public Function Formatea_FichaHistorica(ByVal str_Cadena As String, ByVal bl_IsHTML As Boolean) As String
         Try
-            Dim int_Longitud As Integer = 0
+            Dim int_Posicion As Integer = 0
             Dim str_Caracter1, str_Caracter2, str_Caracter3 As Char
             Dim str_SinCaracterSeparador As String
-            Dim int_VecesEncontrado As Integer
             Dim int_IndicadorFin As Integer
 
-            'Obtiene la longitud de la cadena
-            int_Longitud = 0
+            'Posición de lectura en la cadena
+            int_Posicion = 0
             ' For Each only limits the number of passes. The position actually read is
-            ' int_Longitud, which jumps ahead by 3 after "@@|". Three characters are read per
+            ' int_Posicion, which jumps ahead by 3 after "@@|". Three characters are read per
             ' pass, so the loop ends through the ArgumentOutOfRangeException once fewer than
-            ' three remain from int_Longitud.
+            ' three remain from int_Posicion.
             For Each chr As Char In str_Cadena
                 Try
                     'Obtiene el Valor de los primeros 3 caracteres
-                    str_Caracter1 = (str_Cadena.Substring(int_Longitud, 1))
-                    str_Caracter2 = (str_Cadena.Substring(int_Longitud + 1, 1))
-                    str_Caracter3 = (str_Cadena.Substring(int_Longitud + 2, 1))
+                    str_Caracter1 = (str_Cadena.Substring(int_Posicion, 1))
+                    str_Caracter2 = (str_Cadena.Substring(int_Posicion + 1, 1))
+                    str_Caracter3 = (str_Cadena.Substring(int_Posicion + 2, 1))
 
                 Catch ex As ArgumentOutOfRangeException
 
@@ -992,8 +968,8 @@ Public Class Formateo
                         If str_Caracter3 = "|" Then
                             'Concatena un Solo @
                             str_SinCaracterSeparador &= "@"
-                            'Incrementa el Valor de la Longitud para No Validar el Ultimo @|
-                            int_Longitud = int_Longitud + 2
+                            'Incrementa la Posición para No Validar el Ultimo @|
+                            int_Posicion = int_Posicion + 2
                             ' Once set, int_IndicadorFin stays 1 for the rest of the call.
                             int_IndicadorFin = 1
                         Else
@@ -1005,13 +981,13 @@ Public Class Formateo
                     End If
                 Else
                     'SALTOS DE LINEA PASAN A SER <BR> SI SE REQUIERE
-                    If Asc(str_Caracter1) = 10 Or Asc(str_Caracter1) = 13 Then
+                    If str_Caracter1 = ControlChars.Lf Or str_Caracter1 = ControlChars.Cr Then
                         If bl_IsHTML Then str_SinCaracterSeparador &= "<br>"
                     Else
                         str_SinCaracterSeparador &= str_Caracter1
                     End If
                 End If
-                int_Longitud = int_Longitud + 1
+                int_Posicion = int_Posicion + 1
             Next
 
             ' When no "@@|" was seen, exactly two characters are left after the last
@@ -1020,8 +996,8 @@ Public Class Formateo
             ' An input under two characters makes these Substring calls raise, and the exception
             ' message is returned as the result.
             If int_IndicadorFin = 0 Then
-                str_Caracter1 = (str_Cadena.Substring(int_Longitud, 1))
-                str_Caracter2 = (str_Cadena.Substring(int_Longitud + 1, 1))
+                str_Caracter1 = (str_Cadena.Substring(int_Posicion, 1))
+                str_Caracter2 = (str_Cadena.Substring(int_Posicion + 1, 1))
 
                 If str_Caracter1 = "@" Then
                     str_SinCaracterSeparador &= " "
@@ -1035,7 +1011,7 @@ Public Class Formateo
                     str_SinCaracterSeparador &= str_Caracter2
                 End If
             ElseIf int_IndicadorFin = 1 Then
-                For Each chrResto As Char In str_Cadena.Substring(int_Longitud)
+                For Each chrResto As Char In str_Cadena.Substring(int_Posicion)
                     If chrResto = "@" Then str_SinCaracterSeparador &= " " Else str_SinCaracterSeparador &= chrResto
                 Next
             End If
@@ -1227,7 +1203,7 @@ Public Class Formateo
     ''' <remarks></remarks>
     Public Function Redondea_Cantidad(ByVal str_Numero As String, ByVal int_Decimales As Integer) As String
         Dim str_Entero, str_Dec As String
-        Dim int_Residuo, int_Contador, int_TamañoDecimal As Integer
+        Dim int_Contador, int_TamañoDecimal As Integer
         ' This runs before the Try, so non-numeric text raises to the caller. Fix cuts toward
         ' zero, so "-2.5" gives the integer part "-2" that the text holds.
         str_Entero = CStr(Fix(str_Numero))
@@ -1256,16 +1232,16 @@ Public Class Formateo
                     str_Dec = Left(str_Dec, int_Decimales)
                     int_TamañoDecimal = str_Dec.Length
                     ' Val reads the empty text left with zero decimals as 0.
-                    Dim int_Redondeo As Double = Val(str_Dec)
-                    int_Redondeo = int_Redondeo + 1
+                    Dim dbl_Redondeo As Double = Val(str_Dec)
+                    dbl_Redondeo = dbl_Redondeo + 1
 
                     ' A carry out of the decimals shows as one extra digit. "12.996" with 2
                     ' gives 99 + 1 = 100, three digits, so the integer part goes to 13 and the
                     ' decimals become "00", giving "13.00".
-                    If Len(CStr(int_Redondeo)) = int_Decimales + 1 Then
+                    If Len(CStr(dbl_Redondeo)) = int_Decimales + 1 Then
                         str_Entero = CDbl(str_Entero) + If(Left(str_Numero, 1) = "-", -1, 1)
                     End If
-                    str_Dec = Right(CStr(int_Redondeo), int_Decimales)
+                    str_Dec = Right(CStr(dbl_Redondeo), int_Decimales)
 
                     int_Contador = str_Dec.Length
 
@@ -1303,7 +1279,7 @@ Public Class Formateo
     ''' <returns>String Truncada</returns>
     ''' <remarks></remarks>
     Public Function Truncar_Numero_Decimal(ByVal sNumeroDecimal As String, ByVal Decimales_a_Truncar As Integer) As String
-        Dim sCadena(4) As String
+        Dim sCadena() As String
         Dim sEntero As String = ""
         Dim sDecimales As String = ""
         Dim sResultado As String
@@ -1390,7 +1366,7 @@ Public Class Formateo
         Saux = Replace(Saux, "EXECUTE", "")
 
         Saux = Replace(Saux, ";", "")
-        Saux = Replace(Saux, Chr(34), "")
+        Saux = Replace(Saux, ControlChars.Quote, "")
         ' This resolves the marker from the first replacement, so it must stay after the "]"
         ' replacement.
         Saux = Replace(Saux, "[[" & vbNullChar, "[[]")
@@ -1423,16 +1399,16 @@ Public Class Formateo
     ''' <returns>Cadena de Resumen</returns>
     ''' <remarks></remarks>
     Public Function ObtieneResumen(ByVal sCadena As String, ByVal iLongitudMaxima As Integer) As String
-        Dim iPosiciOn As Integer
+        Dim iPosicion As Integer
         Try
             If sCadena.Length > iLongitudMaxima Then
                 ' The search runs back from index iLongitudMaxima inclusive, so the kept text
                 ' is at most iLongitudMaxima characters plus "...": "hola mundo feliz" with 8
                 ' gives "hola...". With no space in that range the text is cut at
                 ' iLongitudMaxima.
-                iPosiciOn = sCadena.LastIndexOf(" ", iLongitudMaxima)
-                If iPosiciOn < 0 Then iPosiciOn = iLongitudMaxima
-                Return (sCadena.Substring(0, iPosiciOn) & "...")
+                iPosicion = sCadena.LastIndexOf(" ", iLongitudMaxima)
+                If iPosicion < 0 Then iPosicion = iLongitudMaxima
+                Return (sCadena.Substring(0, iPosicion) & "...")
             Else
                 Return sCadena
             End If
@@ -1527,14 +1503,11 @@ Public Class Formateo
     ''' <returns>Integer</returns>
     ''' <remarks></remarks>
     Private Function F_TotalElementos(ByVal sTexto As String, ByVal iTamanioSubCadena As Integer, ByVal bObtenerPalabrasCompletas As Boolean) As Integer
-        Dim sResultado(50) As String
         Dim iTotalElementos As Integer
-        Dim sSubTexto As String
         Dim iPosiInicio As Integer
         Dim iFinSubCadena As Integer = 0
 
         iTotalElementos = 0
-        sSubTexto = ""
 
         If sTexto.Length <= iTamanioSubCadena Then
             ' Text that fits in one piece returns 0, which gives a one-slot array.
