@@ -160,10 +160,8 @@ Public Class Encriptacion
         'M******************************************************************************
         Dim iI As Integer
         Dim lCant As Long
-        Dim sResultado As String
         Dim sCadenaA, sCadenaE As String
 
-        iI = Len(NumeroSerie)
         sCadenaA = NumeroSerie
 
         sCadenaE = ""
@@ -190,11 +188,9 @@ Public Class Encriptacion
         'Modificado     : Dic/03/13
         'M******************************************************************************
         Dim sCadenaA, sCadenaE As String
-        Dim lAglne1 As Long
-        Dim lAglne2 As Long
-        Dim lAglne3 As Long
+        Dim lDigitoClave As Long
+        Dim lGrupo As Long
         Dim iI As Integer
-        Dim lCant As Long
 
         'Si la longuitud de la cadena original es impar se agrega un dígito adicional
         'para que el algoritmo busque tres dígitos y de esta forma no se halle p.ej: 5.
@@ -205,17 +201,16 @@ Public Class Encriptacion
 
         sCadenaA = Información
 
-        lAglne1 = ExtraeDigito(Aleatorio)
-        lAglne2 = lAglne1
+        lDigitoClave = ExtraeDigito(Aleatorio)
         sCadenaE = ""
 
         For iI = Len(sCadenaA) To 1 Step -3
-            lAglne3 = Val(Mid(sCadenaA, iI - 2, 3)) + lAglne2
+            lGrupo = Val(Mid(sCadenaA, iI - 2, 3)) + lDigitoClave
             ' As text each group becomes one character, so a code over 255 wraps around;
             ' DesEncripta adds the 256 back.
-            If Not ResultadoNumerico Then lAglne3 = lAglne3 Mod 256
-            sCadenaE = Format(lAglne3, "000") & sCadenaE
-            lAglne2 = ExtraeDigito(lAglne3)
+            If Not ResultadoNumerico Then lGrupo = lGrupo Mod 256
+            sCadenaE = Format(lGrupo, "000") & sCadenaE
+            lDigitoClave = ExtraeDigito(lGrupo)
         Next iI
 
 
@@ -242,10 +237,9 @@ Public Class Encriptacion
         'M******************************************************************************
         Dim sEncriptada As String
         Dim sCadenaA, sCadenaE As String
-        Dim lAglne1 As Long
-        Dim lAglne2 As Long
-        Dim lAglne3 As Long
-        Dim lAglne4 As Long
+        Dim lAleatorio As Long
+        Dim lDigitoClave As Long
+        Dim lGrupo As Long
         Dim iI As Integer
 
         'Si recibió una cadena vacía entonces sale porque muy probablemente
@@ -261,11 +255,10 @@ Public Class Encriptacion
 
         sCadenaE = Informacion
         iI = Len(sCadenaE)
-        lAglne1 = Val(Mid(sCadenaE, iI - 2, 3))
+        lAleatorio = Val(Mid(sCadenaE, iI - 2, 3))
         sCadenaA = Informacion
 
-        lAglne2 = ExtraeDigito(lAglne1)
-        lAglne3 = lAglne2
+        lDigitoClave = ExtraeDigito(lAleatorio)
         sEncriptada = ""
 
         For iI = Len(sCadenaA) - 3 To 1 Step -3
@@ -275,10 +268,10 @@ Public Class Encriptacion
                 Exit For
             End If
 
-            lAglne4 = Val(Mid(sCadenaA, iI - 2, 3)) - lAglne3
-            If lAglne4 < 0 Then lAglne4 = lAglne4 + 256
-            sEncriptada = Format(lAglne4, "000") & sEncriptada
-            lAglne3 = ExtraeDigito(Val(Mid(sCadenaA, iI - 2, 3)))
+            lGrupo = Val(Mid(sCadenaA, iI - 2, 3)) - lDigitoClave
+            If lGrupo < 0 Then lGrupo = lGrupo + 256
+            sEncriptada = Format(lGrupo, "000") & sEncriptada
+            lDigitoClave = ExtraeDigito(Val(Mid(sCadenaA, iI - 2, 3)))
         Next iI
 
         DesEncripta = sEncriptada
@@ -360,7 +353,6 @@ nuevoCiclo:
             Dim iCantidadCaracteres As Integer
             Dim iPosicionCaracter As Integer
             Dim iNumeroAleatorio As Integer
-            Dim sCadenaAuxiliar As String
             Dim sParte1 As String
             Dim sParte2 As String
 
@@ -477,7 +469,7 @@ nuevoCiclo:
 
         For i = 0 To cadena.Length - 1
             Caracter = cadena.Substring(CInt(i), 1)
-            If Not CarcterValido(CChar(Caracter)) Then
+            If Not CaracterValido(CChar(Caracter)) Then
                 resultado = resultado & "T"
             Else
                 resultado = resultado & Caracter
@@ -486,7 +478,7 @@ nuevoCiclo:
         F_ValidarContraseña = resultado
     End Function
 
-    Private Function CarcterValido(ByVal pChar As Char) As Boolean
+    Private Function CaracterValido(ByVal pChar As Char) As Boolean
 
         'Descripcion : Funcion que valida que un caracter sea valido incluye numeros y letras
         'Entradas    : caracter
@@ -525,18 +517,17 @@ nuevoCiclo:
         'M*****************************************************************************
 
 
-        Dim objEncriptar As New FuncionesGenerales10.Encriptacion
         Dim strCadena, strResultadoContar As String
-        Dim lAzarAPP(3) As String
+        Dim arrSumas() As String
 
         strCadena = ""
 
         Try
 
-            strCadena = objEncriptar.Encripta_Medio("EVTATO" & strCadenaParametros & "2014", 1, True)
+            strCadena = Encripta_Medio("EVTATO" & strCadenaParametros & "2014", 1, True)
             strResultadoContar = ContarCadena(strCadena)
-            lAzarAPP = strResultadoContar.Split("|")
-            Genera_Cadena_Parametros_FormaSegura = lAzarAPP(0) & lAzarAPP(1) & lAzarAPP(2) & strCadena
+            arrSumas = strResultadoContar.Split("|")
+            Genera_Cadena_Parametros_FormaSegura = arrSumas(0) & arrSumas(1) & arrSumas(2) & strCadena
 
         Catch ex As Exception
 
@@ -548,8 +539,7 @@ nuevoCiclo:
 
     Private Function ContarCadena(ByVal strCadena As String) As String
         Dim i As Integer
-        Dim dblAux, dblAuxPares, dblAuxImpares, dblTot As Double
-        Dim strPares, strImpares As String
+        Dim dblAux, dblAuxPares, dblAuxImpares As Double
 
         Dim objFormateo As New FuncionesGenerales10.Formateo
 
@@ -557,7 +547,6 @@ nuevoCiclo:
         dblAux = 0
         dblAuxPares = 0
         dblAuxImpares = 0
-        dblTot = 0
 
         While i <= strCadena.Length() - 1
 
@@ -587,10 +576,9 @@ nuevoCiclo:
         'Modificado                 :  
         'M*****************************************************************************
 
-        Dim objEncriptar As New FuncionesGenerales10.Encriptacion
-        Dim strCadena, strResultadoContar, strCadenaAux, strNo_Querido, _
+        Dim strCadena, strResultadoContar, strCadenaAux, strSumaEsperada, _
             str1, str2, str3 As String
-        Dim lAzarAPP(3) As String
+        Dim arrSumas() As String
 
         strCadena = ""
         strCadenaAux = ""
@@ -608,30 +596,30 @@ nuevoCiclo:
             strCadenaEncriptada = strCadenaAux
 
             strResultadoContar = ContarCadena(strCadenaEncriptada)
-            lAzarAPP = strResultadoContar.Split("|")
+            arrSumas = strResultadoContar.Split("|")
 
-            strNo_Querido = lAzarAPP(0)
-            If str1 = strNo_Querido Then
+            strSumaEsperada = arrSumas(0)
+            If str1 = strSumaEsperada Then
             Else
                 Verifica_Cadena_Parametros_FormaSegura = "0|Cadena Invalida"
                 Exit Function
             End If
 
-            strNo_Querido = lAzarAPP(1)
-            If str2 = strNo_Querido Then
+            strSumaEsperada = arrSumas(1)
+            If str2 = strSumaEsperada Then
             Else
                 Verifica_Cadena_Parametros_FormaSegura = "0|Cadena Invalida"
                 Exit Function
             End If
 
-            strNo_Querido = lAzarAPP(2)
-            If str3 = strNo_Querido Then
+            strSumaEsperada = arrSumas(2)
+            If str3 = strSumaEsperada Then
             Else
                 Verifica_Cadena_Parametros_FormaSegura = "0|Cadena Invalida"
                 Exit Function
             End If
 
-            strCadena = objEncriptar.Encripta_Medio(strCadenaEncriptada, 2, True)
+            strCadena = Encripta_Medio(strCadenaEncriptada, 2, True)
 
             strCadenaAux = strCadena.Substring(0, 6)
             If strCadenaAux = "EVTATO" Then
@@ -677,8 +665,8 @@ nuevoCiclo:
         'Desarrollo: Jul 18/2013
         'Modificado: 
         'M*****************************************************************************
-        Dim strValor, strStatusCadena(3) As String
-        Dim iLargoParametros_Encriptados, iPosicion, iPosicionFin As Integer
+        Dim strValor As String
+        Dim iPosicion, iPosicionFin As Integer
         strValor = ""
         iPosicion = 0
 
