@@ -33,7 +33,7 @@ Public Class CargarDDL
         Next
     End Sub
     Public Function LlenarDDL_Minuto(ByVal ElementoLLenar As DropDownList, ByVal sIngresarMensaje As Boolean, ByVal bMostrarTitulo As Boolean, ByVal sTexto As String) As DropDownList
-        Dim iMes As Integer = 0
+        Dim iMinuto As Integer = 0
         ElementoLLenar.Items.Clear()
         If sIngresarMensaje Then
             ' Value "0" marks the prompt, and Verifica_ExistenciaInformacionDataSet looks for that
@@ -43,18 +43,18 @@ Public Class CargarDDL
 
         ' Minutes run 00 to 59. Text and value are the same, including the " Minutos" suffix when a
         ' title is shown.
-        While Not iMes > 59
+        While Not iMinuto > 59
             Dim sTextoDescripcion As String
 
             If Not bMostrarTitulo Then
-                sTextoDescripcion = FormateaConceroInicial(iMes.ToString())
+                sTextoDescripcion = FormateaConceroInicial(iMinuto.ToString())
             Else
-                sTextoDescripcion = FormateaConceroInicial(iMes.ToString()) + " Minutos"
+                sTextoDescripcion = FormateaConceroInicial(iMinuto.ToString()) + " Minutos"
             End If
 
             ElementoLLenar.Items.Add(New ListItem(sTextoDescripcion, sTextoDescripcion))
 
-            iMes = iMes + 1
+            iMinuto = iMinuto + 1
         End While
 
         Return ElementoLLenar
@@ -81,7 +81,7 @@ Public Class CargarDDL
     ''' <param name="bMostrarTitulo">visualiza AM,PM,Horas</param>
     Public Function Llenar_Horas(ByVal ElementoLLenar As DropDownList, ByVal bHoraMilitar As Boolean, ByVal bMostrar30Minutos As Boolean, ByVal bMostrar00Minutos As Boolean, ByVal bMostrarTitulo As Boolean, ByVal sIngresarMensaje As Boolean, ByVal sTexto As String) As DropDownList
 
-        Dim iMes As Integer = 0
+        Dim iHora As Integer = 0
         ElementoLLenar.Items.Clear()
 
         If sIngresarMensaje Then
@@ -89,7 +89,7 @@ Public Class CargarDDL
         End If
 
         ' Hours run 0 to 23, so there is never a 24 entry.
-        While Not iMes > 23
+        While Not iHora > 23
             Dim sSimboloposterior As String
             Dim sSimboloAnterior As String
             Dim sValor As String
@@ -106,15 +106,15 @@ Public Class CargarDDL
                 Else
                     sSimboloAnterior = ""
                 End If
-                sValor = FormateaConceroInicial(iMes.ToString())
+                sValor = FormateaConceroInicial(iHora.ToString())
             Else
                 ' In 12-hour mode midnight and hours 13 to 23 appear only with a title: midnight as
                 ' "12 AM", the others as hour minus 12 plus " PM", so 15 gives "03 PM". Without a
                 ' title they become "X" and are skipped, leaving 01 to 12. Noon is "12 PM".
-                If iMes > 12 Or iMes = 0 Then
+                If iHora > 12 Or iHora = 0 Then
                     If bMostrarTitulo Then
-                        sSimboloAnterior = If(iMes = 0, " AM", " PM")
-                        sValor = FormateaConceroInicial(If(iMes = 0, 12, iMes - 12))
+                        sSimboloAnterior = If(iHora = 0, " AM", " PM")
+                        sValor = FormateaConceroInicial(If(iHora = 0, 12, iHora - 12))
                     Else
                         sSimboloAnterior = ""
                         sValor = "X"
@@ -123,12 +123,12 @@ Public Class CargarDDL
                 Else
 
                     If bMostrarTitulo Then
-                        sSimboloAnterior = If(iMes = 12, " PM", " AM")
+                        sSimboloAnterior = If(iHora = 12, " PM", " AM")
                     Else
                         sSimboloAnterior = ""
                     End If
 
-                    sValor = FormateaConceroInicial(iMes.ToString())
+                    sValor = FormateaConceroInicial(iHora.ToString())
 
                 End If
             End If
@@ -138,9 +138,9 @@ Public Class CargarDDL
             If bMostrar30Minutos Then
                 ' The value is HHmm when half hours are shown: hour 9 gives "0900" here and "0930"
                 ' for the half hour. Otherwise it is just "09".
-                sTextoDec = FormateaConceroInicial(iMes.ToString()) + "00"
+                sTextoDec = FormateaConceroInicial(iHora.ToString()) + "00"
             Else
-                sTextoDec = FormateaConceroInicial(iMes.ToString())
+                sTextoDec = FormateaConceroInicial(iHora.ToString())
             End If
 
             If sValor <> "X" Then
@@ -158,29 +158,29 @@ Public Class CargarDDL
                     Else
                         sSimboloAnterior = ""
                     End If
-                    sValor = FormateaConceroInicial(iMes.ToString())
+                    sValor = FormateaConceroInicial(iHora.ToString())
                 Else
-                    If iMes > 12 Or iMes = 0 Then
+                    If iHora > 12 Or iHora = 0 Then
                         If bMostrarTitulo Then
-                            sSimboloAnterior = If(iMes = 0, " AM", " PM")
-                            sValor = FormateaConceroInicial(If(iMes = 0, 12, iMes - 12))
+                            sSimboloAnterior = If(iHora = 0, " AM", " PM")
+                            sValor = FormateaConceroInicial(If(iHora = 0, 12, iHora - 12))
                         Else
                             sSimboloAnterior = ""
                             sValor = "X"
                         End If
                     Else
                         If bMostrarTitulo Then
-                            sSimboloAnterior = If(iMes = 12, " PM", " AM")
+                            sSimboloAnterior = If(iHora = 12, " PM", " AM")
                         Else
                             sSimboloAnterior = ""
                         End If
 
-                        sValor = FormateaConceroInicial(iMes.ToString())
+                        sValor = FormateaConceroInicial(iHora.ToString())
                     End If
 
                 End If
 
-                sTextoDec = FormateaConceroInicial(iMes.ToString()) + "30"
+                sTextoDec = FormateaConceroInicial(iHora.ToString()) + "30"
 
                 If sValor <> "X" Then
                     ' When bMostrar00Minutos is set, the half-hour entry is skipped, leaving only
@@ -192,7 +192,7 @@ Public Class CargarDDL
 
             End If
 
-            iMes = iMes + 1
+            iHora = iHora + 1
         End While
 
         Return ElementoLLenar
@@ -202,7 +202,7 @@ Public Class CargarDDL
     ''' llena los dias ha partir de un dia al final del mes
     ''' </summary>
     Public Function LlenarDDL_Dia_Actual(ByVal ElementoLLenar As DropDownList, ByVal ApartirDiaActual As Boolean, ByVal dMes As Integer, ByVal dAnio As Integer, ByVal sIngresarMensaje As Boolean, ByVal sTexto As String) As DropDownList
-        Dim dPrimerDiaDelMes As Date
+        Dim dUltimoDiaDelMes As Date
         Dim iDia As Integer
         Dim iFinDia As Integer
         Dim str_Dato As String
@@ -210,8 +210,8 @@ Public Class CargarDDL
         ' Day 0 of the following month is the last day of month dMes, so iFinDia is that month's
         ' length. For example, dMes = 2 in a leap year gives 29, and dMes = 12 rolls into January
         ' of the next year and gives 31.
-        dPrimerDiaDelMes = DateSerial(dAnio, dMes + 1, 0)
-        iFinDia = Day(dPrimerDiaDelMes)
+        dUltimoDiaDelMes = DateSerial(dAnio, dMes + 1, 0)
+        iFinDia = Day(dUltimoDiaDelMes)
 
         If ApartirDiaActual Then
             ' Today's day number is used whatever dMes and dAnio are. If it is larger than the
@@ -240,19 +240,19 @@ Public Class CargarDDL
     ''' Llena el ddl con dias desde 01 hasta 31
     ''' </summary>
     Public Function LlenarDDL_Dia(ByVal ElementoLLenar As DropDownList, ByVal sIngresarMensaje As Boolean, ByVal sTexto As String) As DropDownList
-        Dim iMes As Integer = 1
+        Dim iDia As Integer = 1
         ElementoLLenar.Items.Clear()
 
         If sIngresarMensaje Then
             ElementoLLenar.Items.Add(New ListItem(sTexto, "0"))
         End If
 
-        While Not iMes > 31
+        While Not iDia > 31
             Dim sValor As String
 
-            sValor = FormateaConceroInicial(iMes.ToString())
+            sValor = FormateaConceroInicial(iDia.ToString())
             ElementoLLenar.Items.Add(New ListItem(sValor, sValor))
-            iMes = iMes + 1
+            iDia = iDia + 1
 
         End While
         Return ElementoLLenar
@@ -467,7 +467,6 @@ Public Class CargarDDL
         Dim ds_Tablas As New DataSet
         Dim MyVal As New Validaciones
         Dim MyOperacionDS As New OperacionDataSet
-        Dim MyFunc As New FuncionesConObjetos
         Dim val_Clave As Object
 
         ' A numeric string selects the table by position, anything else selects it by name.

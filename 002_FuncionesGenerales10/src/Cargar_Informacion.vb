@@ -217,7 +217,7 @@ Public Class Cargar_Informacion
         'ENTRADAS    : 
         'DESARROLLO  : mayo 17/09 
 
-        Dim iIndice, iDiasAlfinalizar As Integer
+        Dim iIndice As Integer
         Dim sSQL As String
         Dim Ds_Retorno As New DataSet
         Dim ob_Ds As New OperacionDataSet
@@ -228,9 +228,9 @@ Public Class Cargar_Informacion
         sSQL = "Indice|I¬Descripcion|S"
         Ds_Retorno = ob_Ds.Crear_DataSet_String(sSQL)
 
-        Dim FechaActual As Date = DateSerial(dAnio, dMes + 1, 0)
+        Dim FechaUltimoDiaMes As Date = DateSerial(dAnio, dMes + 1, 0)
         Dim ValorUltimoDiaMes As Integer
-        ValorUltimoDiaMes = Day(FechaActual)
+        ValorUltimoDiaMes = Day(FechaUltimoDiaMes)
 
         If ApartirDiaActual = True Then
             'Se lleva a partir del día actual
@@ -389,7 +389,7 @@ Public Class Cargar_Informacion
         'ENTRADAS    : 
         'DESARROLLO  : mayo 17/09 
 
-        Dim iIndice, iAnioActual, iAnioFinal As Integer
+        Dim iAnioActual, iAnioFinal As Integer
         Dim sSQL As String
         Dim Ds_Retorno As New DataSet
         Dim ob_Ds As New OperacionDataSet
@@ -482,4 +482,4 @@ Public Class Cargar_Informacion
 
     End Function
 
-End Class 'Cargar_Infomacion
+End Class 'Cargar_Informacion
