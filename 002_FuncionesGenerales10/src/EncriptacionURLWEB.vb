@@ -51,11 +51,8 @@ Public Class EncriptacionURLWEB
     Private Function ExtraeValoresSerie(ByVal NumeroSerie As String) As String
 
         Dim AuxNumeroSerie, Serie As String
-        Dim LongSerie As Integer
         Dim Retorno As Long
 
-
-        LongSerie = Len(NumeroSerie)
 
         AuxNumeroSerie = NumeroSerie
 
