@@ -20,26 +20,26 @@ Public Class FichaHistorica_SQL
     Public Function F_IngresarFicha(ByVal sTexto As String, ByVal sUsuario As String, ByVal sCadena_Conexion As String) As String
         Dim contador_ini As Integer
         Dim contador_fin As Integer
-        Dim sID_FechaHistorica As String = F_SET_INSERT_TBL_FICHAHISTORICA(sUsuario, sCadena_Conexion)
-        If Not IsNumeric(sID_FechaHistorica) Then Return sID_FechaHistorica
+        Dim sID_FichaHistorica As String = F_SET_INSERT_TBL_FICHAHISTORICA(sUsuario, sCadena_Conexion)
+        If Not IsNumeric(sID_FichaHistorica) Then Return sID_FichaHistorica
         contador_ini = 0
         contador_fin = 50
-        Dim sinvalor As String
+        Dim sID_Detalle As String
         ' Only full 50-character pieces are written here. For 120 characters it writes 0-50 and
         ' 50-100 and leaves contador_ini at 100.
         While contador_fin <= sTexto.Length
-            sinvalor = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_FechaHistorica, sTexto.Substring(contador_ini, contador_fin - contador_ini), sUsuario, sCadena_Conexion)
-            If Not IsNumeric(sinvalor) Then Return sinvalor
+            sID_Detalle = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_FichaHistorica, sTexto.Substring(contador_ini, contador_fin - contador_ini), sUsuario, sCadena_Conexion)
+            If Not IsNumeric(sID_Detalle) Then Return sID_Detalle
             contador_ini = contador_fin
             contador_fin = contador_ini + 50
         End While
         ' Writes the remainder, 100-120 in the 120-character case. When the length is an exact
         ' multiple of 50, or sTexto is empty, there is no remainder to write.
         If contador_ini < sTexto.Length Then
-            sinvalor = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_FechaHistorica, sTexto.Substring(contador_ini, sTexto.Length - contador_ini), sUsuario, sCadena_Conexion)
-            If Not IsNumeric(sinvalor) Then Return sinvalor
+            sID_Detalle = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_FichaHistorica, sTexto.Substring(contador_ini, sTexto.Length - contador_ini), sUsuario, sCadena_Conexion)
+            If Not IsNumeric(sID_Detalle) Then Return sID_Detalle
         End If
-        Return sID_FechaHistorica
+        Return sID_FichaHistorica
     End Function
 
     ''' <summary>
@@ -56,16 +56,16 @@ Public Class FichaHistorica_SQL
         F_SET_DELETE_TBL_FICHAHISTORICADET(sID_Ficha, sCadena_Conexion)
         contador_ini = 0
         contador_fin = 50
-        Dim sinvalor As String
+        Dim sID_Detalle As String
         While contador_fin <= sTexto.Length
-            sinvalor = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_Ficha, sTexto.Substring(contador_ini, contador_fin - contador_ini), sUsuario, sCadena_Conexion)
-            If Not IsNumeric(sinvalor) Then Return F_RestaurarDetalle(sID_Ficha, dsAnterior, sinvalor, sCadena_Conexion)
+            sID_Detalle = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_Ficha, sTexto.Substring(contador_ini, contador_fin - contador_ini), sUsuario, sCadena_Conexion)
+            If Not IsNumeric(sID_Detalle) Then Return F_RestaurarDetalle(sID_Ficha, dsAnterior, sID_Detalle, sCadena_Conexion)
             contador_ini = contador_fin
             contador_fin = contador_ini + 50
         End While
         If contador_ini < sTexto.Length Then
-            sinvalor = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_Ficha, sTexto.Substring(contador_ini, sTexto.Length - contador_ini), sUsuario, sCadena_Conexion)
-            If Not IsNumeric(sinvalor) Then Return F_RestaurarDetalle(sID_Ficha, dsAnterior, sinvalor, sCadena_Conexion)
+            sID_Detalle = F_SET_INSERT_TBL_FICHAHISTORICADET(sID_Ficha, sTexto.Substring(contador_ini, sTexto.Length - contador_ini), sUsuario, sCadena_Conexion)
+            If Not IsNumeric(sID_Detalle) Then Return F_RestaurarDetalle(sID_Ficha, dsAnterior, sID_Detalle, sCadena_Conexion)
         End If
         Return sID_Ficha
     End Function
@@ -106,15 +106,13 @@ Public Class FichaHistorica_SQL
 #Region "SP FICHAHISTORICA"
 
     Private Function F_GET_TBL_FICHAHISTORICA(ByVal pID_FICHAHISTORICA As String, ByVal pSTATUS As String, ByVal sCadena_Conexion As String) As DataSet
-        Dim ds2_TblFechaHistorica As New DataSet
         If Validar_Datos_Get_TBL_FICHAHISTORICA(pID_FICHAHISTORICA, pSTATUS) = True Then
             Try
                 ' Single quotes are doubled so each value stays inside its quoted literal in the
                 ' EXEC text built here. The same pattern is used in every procedure call assembled
                 ' as a string.
                 str_cadenaSQL = "SP_GET_TBL_FICHAHISTORICA '" & Replace(pID_FICHAHISTORICA, "'", "''") & "', '" & Replace(pSTATUS, "'", "''") & "'"
-                ds2_TblFechaHistorica = MCC_MyFunciones.TraeDataSetSQL(str_cadenaSQL, sCadena_Conexion)
-                Return ds2_TblFechaHistorica
+                Return MCC_MyFunciones.TraeDataSetSQL(str_cadenaSQL, sCadena_Conexion)
             Catch ex As Exception
                 str_mensaje = ex.Message
                 Return FG_Validaciones.CreaDataSetError("0", str_mensaje)
@@ -130,9 +128,6 @@ Public Class FichaHistorica_SQL
     ''' the content.
     ''' </summary>
     Private Function F_SET_INSERT_TBL_FICHAHISTORICA(ByVal pUSUARIOREGISTRO As String, ByVal sCadena_Conexion As String) As String
-        Dim ds2_TblFechaHistorica As New DataSet
-        Dim myID As String
-        Dim myNewId As String
         Dim myCnn2 As New SqlConnection
         Dim myCmm2 As New SqlCommand
         Dim myPrm2 As New SqlParameter
@@ -152,9 +147,7 @@ Public Class FichaHistorica_SQL
                 myCmm2.ExecuteNonQuery()
                 myCnn2.Close()
                 ' Convert.ToString turns a DBNull output value into "".
-                myNewId = Convert.ToString(myCmm2.Parameters("@POU_ID_FICHAHISTORICA").Value)
-                myID = myNewId
-                Return myID
+                Return Convert.ToString(myCmm2.Parameters("@POU_ID_FICHAHISTORICA").Value)
             Catch ex As Exception
                 myCnn2.Close()
                 str_mensaje = ex.Message
@@ -166,12 +159,10 @@ Public Class FichaHistorica_SQL
     End Function
 
     Private Function F_SET_UPDATE_TBL_FICHAHISTORICA(ByVal pID_FICHAHISTORICA As String, ByVal pUSUARIOREGISTRO As String, ByVal pSTATUS As String, ByVal sCadena_Conexion As String) As DataSet
-        Dim ds2_TblFechaHistorica As New DataSet
         If Validar_Datos_Update_TBL_FICHAHISTORICA(pID_FICHAHISTORICA, pUSUARIOREGISTRO, pSTATUS) = True Then
             Try
                 str_cadenaSQL = "SP_SET_UPDATE_TBL_FICHAHISTORICA '" & Replace(pID_FICHAHISTORICA, "'", "''") & "', '" & Replace(pUSUARIOREGISTRO, "'", "''") & "', '" & Replace(pSTATUS, "'", "''") & "'"
-                ds2_TblFechaHistorica = MCC_MyFunciones.EjecutaQuerySQL(str_cadenaSQL, sCadena_Conexion)
-                Return ds2_TblFechaHistorica
+                Return MCC_MyFunciones.EjecutaQuerySQL(str_cadenaSQL, sCadena_Conexion)
             Catch ex As Exception
                 str_mensaje = ex.Message
                 Return FG_Validaciones.CreaDataSetError("0", str_mensaje)
@@ -182,12 +173,10 @@ Public Class FichaHistorica_SQL
     End Function
 
     Private Function F_SET_UPDATE_STS_TBL_FICHAHISTORICA(ByVal pID_FICHAHISTORICA As String, ByVal pUSUARIOREGISTRO As String, ByVal pSTATUS As String, ByVal sCadena_Conexion As String) As DataSet
-        Dim ds2_TblFechaHistorica As New DataSet
         If Validar_Datos_Update_Sts_TBL_FICHAHISTORICA(pID_FICHAHISTORICA, pUSUARIOREGISTRO, pSTATUS) = True Then
             Try
                 str_cadenaSQL = "SP_SET_UPDATE_TBL_FICHAHISTORICA_STS '" & Replace(pID_FICHAHISTORICA, "'", "''") & "', '" & Replace(pUSUARIOREGISTRO, "'", "''") & "', '" & Replace(pSTATUS, "'", "''") & "' "
-                ds2_TblFechaHistorica = MCC_MyFunciones.EjecutaQuerySQL(str_cadenaSQL, sCadena_Conexion)
-                Return ds2_TblFechaHistorica
+                Return MCC_MyFunciones.EjecutaQuerySQL(str_cadenaSQL, sCadena_Conexion)
             Catch ex As Exception
                 str_mensaje = ex.Message
                 Return FG_Validaciones.CreaDataSetError("0", str_mensaje)
@@ -266,11 +255,9 @@ Public Class FichaHistorica_SQL
     ''' Not validated. It removes every detail row of the given header in one procedure call.
     ''' </summary>
     Private Function F_SET_DELETE_TBL_FICHAHISTORICADET(ByVal pIDX_FICHAHISTORICAH As String, ByVal sCadena_Conexion As String) As DataSet
-        Dim ds2_TblFechaHistDetalle As New DataSet
         Try
             str_cadenaSQL = "SP_SET_DELETE_TBL_FICHAHISTORICADET '" & Replace(pIDX_FICHAHISTORICAH, "'", "''") & "'"
-            ds2_TblFechaHistDetalle = MCC_MyFunciones.EjecutaQuerySQL(str_cadenaSQL, sCadena_Conexion)
-            Return ds2_TblFechaHistDetalle
+            Return MCC_MyFunciones.EjecutaQuerySQL(str_cadenaSQL, sCadena_Conexion)
         Catch ex As Exception
             str_mensaje = ex.Message
             Return FG_Validaciones.CreaDataSetError("0", str_mensaje)
@@ -282,12 +269,10 @@ Public Class FichaHistorica_SQL
     ''' error DataSet built by FG_Validaciones rather than query rows.
     ''' </summary>
     Private Function F_GET_TBL_FICHAHISTORICADET(ByVal pID_FICHAHISTORICADET As String, ByVal pID_FICHAHISTORICA As String, ByVal pDETALLE As String, ByVal pSTATUS As String, ByVal sCadena_Conexion As String) As DataSet
-        Dim ds2_TblFechaHistDetalle As New DataSet
         If Validar_Datos_Get_TBL_FICHAHISTORICADET(pID_FICHAHISTORICADET, pID_FICHAHISTORICA, pDETALLE, pSTATUS) = True Then
             Try
                 str_cadenaSQL = "SP_GET_TBL_FICHAHISTORICADET '" & Replace(pID_FICHAHISTORICADET, "'", "''") & "', '" & Replace(pID_FICHAHISTORICA, "'", "''") & "', '" & Replace(pDETALLE, "'", "''") & "', '" & Replace(pSTATUS, "'", "''") & "'"
-                ds2_TblFechaHistDetalle = MCC_MyFunciones.TraeDataSetSQL(str_cadenaSQL, sCadena_Conexion)
-                Return ds2_TblFechaHistDetalle
+                Return MCC_MyFunciones.TraeDataSetSQL(str_cadenaSQL, sCadena_Conexion)
             Catch ex As Exception
                 str_mensaje = ex.Message
                 Return FG_Validaciones.CreaDataSetError("0", str_mensaje)
@@ -302,9 +287,6 @@ Public Class FichaHistorica_SQL
     ''' failure. A rejected piece never reaches the database.
     ''' </summary>
     Private Function F_SET_INSERT_TBL_FICHAHISTORICADET(ByVal pID_FICHAHISTORICA As String, ByVal pDETALLE As String, ByVal pUSUARIOREGISTRO As String, ByVal sCadena_Conexion As String) As String
-        Dim ds2_TblFechaHistDetalle As New DataSet
-        Dim myID As String
-        Dim myNewId As String
         Dim myCnn2 As New SqlConnection
         Dim myCmm2 As New SqlCommand
         Dim myPrm2 As New SqlParameter
@@ -333,9 +315,7 @@ Public Class FichaHistorica_SQL
                 myCnn2.Open()
                 myCmm2.ExecuteNonQuery()
                 myCnn2.Close()
-                myNewId = Convert.ToString(myCmm2.Parameters("@POU_ID_FICHAHISTORICADET").Value)
-                myID = myNewId
-                Return myID
+                Return Convert.ToString(myCmm2.Parameters("@POU_ID_FICHAHISTORICADET").Value)
             Catch ex As Exception
                 myCnn2.Close()
                 str_mensaje = ex.Message
@@ -347,12 +327,10 @@ Public Class FichaHistorica_SQL
     End Function
 
     Private Function F_SET_UPDATE_TBL_FICHAHISTORICADET(ByVal pID_FICHAHISTORICADET As String, ByVal pID_FICHAHISTORICA As String, ByVal pDETALLE As String, ByVal pUSUARIOREGISTRO As String, ByVal pSTATUS As String, ByVal sCadena_Conexion As String) As DataSet
-        Dim ds2_TblFechaHistDetalle As New DataSet
         If Validar_Datos_Update_TBL_FICHAHISTORICADET(pID_FICHAHISTORICADET, pID_FICHAHISTORICA, pDETALLE, pUSUARIOREGISTRO, pSTATUS) = True Then
             Try
                 str_cadenaSQL = "SP_SET_UPDATE_TBL_FICHAHISTORICADET '" & Replace(pID_FICHAHISTORICADET, "'", "''") & "', '" & Replace(pID_FICHAHISTORICA, "'", "''") & "', '" & Replace(pDETALLE, "'", "''") & "', '" & Replace(pUSUARIOREGISTRO, "'", "''") & "', '" & Replace(pSTATUS, "'", "''") & "'"
-                ds2_TblFechaHistDetalle = MCC_MyFunciones.EjecutaQuerySQL(str_cadenaSQL, sCadena_Conexion)
-                Return ds2_TblFechaHistDetalle
+                Return MCC_MyFunciones.EjecutaQuerySQL(str_cadenaSQL, sCadena_Conexion)
             Catch ex As Exception
                 str_mensaje = ex.Message
                 Return FG_Validaciones.CreaDataSetError("0", str_mensaje)
@@ -363,12 +341,10 @@ Public Class FichaHistorica_SQL
     End Function
 
     Private Function F_SET_UPDATE_STS_TBL_FICHAHISTORICADET(ByVal pID_FICHAHISTORICADET As String, ByVal pUSUARIOREGISTRO As String, ByVal pSTATUS As String, ByVal sCadena_Conexion As String) As DataSet
-        Dim ds2_TblFechaHistDetalle As New DataSet
         If Validar_Datos_Update_Sts_TBL_FICHAHISTORICADET(pID_FICHAHISTORICADET, pUSUARIOREGISTRO, pSTATUS) = True Then
             Try
                 str_cadenaSQL = "SP_SET_UPDATE_TBL_FICHAHISTORICADET_STS '" & Replace(pID_FICHAHISTORICADET, "'", "''") & "', '" & Replace(pUSUARIOREGISTRO, "'", "''") & "', '" & Replace(pSTATUS, "'", "''") & "' "
-                ds2_TblFechaHistDetalle = MCC_MyFunciones.EjecutaQuerySQL(str_cadenaSQL, sCadena_Conexion)
-                Return ds2_TblFechaHistDetalle
+                Return MCC_MyFunciones.EjecutaQuerySQL(str_cadenaSQL, sCadena_Conexion)
             Catch ex As Exception
                 str_mensaje = ex.Message
                 Return FG_Validaciones.CreaDataSetError("0", str_mensaje)
