@@ -56,14 +56,13 @@ Public Class OperacionDataSet
 
         Dim MyDt_TablaTemp As DataTable
         Dim MyDv_Ordenado As DataView
-        Dim Strg_Ordenamiento As String
         Dim MyDrv_NuevaTablaValores As DataRowView
 
         MyDt_TablaTemp = New DataTable
 
         ' The key is held as Object so that Tables(...) picks the index or the name overload at
         ' run time.
-        Dim myObject As New Object
+        Dim myObject As Object
         Dim MyV As New Validaciones
 
         Try
@@ -134,7 +133,6 @@ Public Class OperacionDataSet
         '****************************************************************************************
         Dim MyObj As Object
         Dim MyDgi_Fila As GridViewRow
-        Dim MyDr_Registro As DataRow
         Dim MyDv_Filtrado As DataView
 
         If IsNumeric(str_Tabla) Then
@@ -209,7 +207,6 @@ Public Class OperacionDataSet
         Dim MyV As New Validaciones 'Para hacer validaciones
         Dim myObj As Object
         Dim MyDgi_Fila As GridViewRow
-        Dim MyDr_Registro As DataRow
         Dim MyDv_Filtrado As DataView
 
         If IsNumeric(str_Tabla) Then
@@ -280,7 +277,7 @@ Public Class OperacionDataSet
         Dim Myds As New DataSet
         Dim str_ValorActual, str_ValorAnterior As String
         Dim MyDvw_Datos As DataView
-        Dim MytabDesAudit_Nueva As DataTable
+        Dim MyDt_SinRepetidos As DataTable
         Dim MyDrv_NuevaTablaValores As DataRowView
 
         Dim myObj As Object
@@ -291,7 +288,7 @@ Public Class OperacionDataSet
         End If
 
         ' Clone copies only the schema, so the new table starts empty with the same columns.
-        MytabDesAudit_Nueva = ds_General.Tables(myObj).Clone
+        MyDt_SinRepetidos = ds_General.Tables(myObj).Clone
         MyDvw_Datos = ds_General.Tables(myObj).DefaultView
 
         If Not ds_General Is Nothing Then
@@ -309,7 +306,7 @@ Public Class OperacionDataSet
                     '          suscribir. (los repetidos sólo se mandan una vez)
                     If str_ValorAnterior <> str_ValorActual Then
                         str_ValorAnterior = str_ValorActual
-                        MytabDesAudit_Nueva.ImportRow(MyDrv_NuevaTablaValores.Row)
+                        MyDt_SinRepetidos.ImportRow(MyDrv_NuevaTablaValores.Row)
                     End If
                 Next
             End If
@@ -317,7 +314,7 @@ Public Class OperacionDataSet
 
         ' The result is a new DataSet holding only the filtered table. The source table keeps its
         ' rows, but its default view keeps the sort set above.
-        Myds.Tables.Add(MytabDesAudit_Nueva)
+        Myds.Tables.Add(MyDt_SinRepetidos)
         Return Myds
 
     End Function
