@@ -16,6 +16,7 @@ Public Class Contrasenias
         Dim min As Double
         Dim max As Double
         Dim valMin As String
+        Dim valMax As String = ""
 
         If iMaxDigitos < iMinDigitos Then Return "ERROR"
 
@@ -25,10 +26,9 @@ Public Class Contrasenias
         'Obtenemos el valor mínimo (ej: 100)
         min = Val(valMin)
         'Ahora hacemos lo mismo con el valor máximo (ej: 999)
-        valMin = ""
-        valMin = myFormat.Rellena_Cadena(valMin, iMaxDigitos, False, "9", False)
+        valMax = myFormat.Rellena_Cadena(valMax, iMaxDigitos, False, "9", False)
         'Obtenemos el valor máximo
-        max = Val(valMin)
+        max = Val(valMax)
         'Obtenemos un valor numérico aleatorio entre "min" y "max"
         Dim bytes(7) As Byte
         Using generador As RandomNumberGenerator = RandomNumberGenerator.Create()
