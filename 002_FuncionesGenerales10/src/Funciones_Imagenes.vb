@@ -15,7 +15,7 @@ Public Class Funciones_Imagenes
     ''' </summary>
     Public Function Reducir_imagen(ByVal sDirectorioOrigen As String, ByVal sArchivoOrigen As String, ByVal sDirectorioDestino As String, ByVal sArchivoDestino As String) As String
         Dim sResultado, sResultadoReducido As String
-        Dim sTamanioOrginal As Double
+        Dim sTamanioOriginal As Double
         Dim sTamanioDestino As Double
         Dim fd As New FuncionesDirectorios
         sResultado = ""
@@ -34,7 +34,7 @@ Public Class Funciones_Imagenes
 
         ' Has no Try, so a missing source file throws out of this method instead of returning
         ' "0|...".
-        sTamanioOrginal = FileLen(sDirectorioOrigen & "/" & sArchivoOrigen)
+        sTamanioOriginal = FileLen(sDirectorioOrigen & "/" & sArchivoOrigen)
         sResultadoReducido = Proceso_Compresion(sDirectorioOrigen & "/" & sArchivoOrigen, sDirectorioDestino & "/" & sArchivoDestino)
         If sResultadoReducido <> "1" Then
             sResultado = "0" & "|" & "Error Compresión: " & sResultadoReducido
@@ -44,7 +44,7 @@ Public Class Funciones_Imagenes
         ' Read only after compression returned "1", when the output file has been written.
         sTamanioDestino = FileLen(sDirectorioDestino & "/" & sArchivoDestino)
 
-        sResultado = "1" & "|" & sDirectorioOrigen & "/" & sArchivoOrigen & "|" & sDirectorioDestino & "/" & sArchivoDestino & "|" & sTamanioOrginal.ToString & "|" & sTamanioDestino.ToString
+        sResultado = "1" & "|" & sDirectorioOrigen & "/" & sArchivoOrigen & "|" & sDirectorioDestino & "/" & sArchivoDestino & "|" & sTamanioOriginal.ToString & "|" & sTamanioDestino.ToString
 
         Return sResultado
     End Function
@@ -85,8 +85,6 @@ Public Class Funciones_Imagenes
     Public Function Descargar_Archivo(ByVal sURL_Archivo As String, ByVal sRuta_Guardar As String, ByVal sNombreArchivo As String, ByVal bComprimir_Solo_Imagen As Boolean) As String
         Dim sResultado As String
         Dim fd As New FuncionesDirectorios
-
-        Dim ft As New FuncionesEspecificas
 
         Try
             fd.VerificarCarpetas(sRuta_Guardar)
