@@ -22,7 +22,6 @@ Public Class Operaciones_SQL
     Public Function TraeDataSetSQL(ByVal strSQL As String, ByVal strCadenaConexion As String) As DataSet
 
         'Declaracion de Variables
-        Dim mQuery As String
         Dim mSQLCmd As New SqlCommand
         Dim mDS As New DataSet
         Dim cnBD As SqlConnection
@@ -37,11 +36,8 @@ Public Class Operaciones_SQL
         ' error DataSet.
         Try
 
-            'Declarando Query
-            mQuery = strSQL
-
             'Ejecutando Query
-            mSQLCmd = New SqlCommand(mQuery, cnBD)
+            mSQLCmd = New SqlCommand(strSQL, cnBD)
 
             'Creando DataAdapterReader de Acceso a Datos
             mDataAdapter = New SqlDataAdapter(mSQLCmd)                      'Creando Instancia al SqlDataAdapter con el Objeto SQLCMD
@@ -131,9 +127,7 @@ Public Class Operaciones_SQL
     Private Function AbrirConexionSql(ByVal sCadenaConexion As String) As SqlConnection
 
         'Definiendo el Objeto SqlConnection con los Datos de Conexion
-        Dim strSSQL As String
-        strSSQL = sCadenaConexion
-        AbrirConexionSql = New SqlConnection(strSSQL)
+        AbrirConexionSql = New SqlConnection(sCadenaConexion)
 
         ' Open errors are dropped here; a closed connection is returned and the caller's command
         ' raises the error inside its own Try.
