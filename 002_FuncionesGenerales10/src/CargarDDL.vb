@@ -528,7 +528,7 @@ Public Class CargarDDL
         Catch exError As Exception
             ' Any exception in the block, including one raised while selecting a value, ends up as
             ' an item with value "0".
-            ElementoLLenar.Items.Add(New ListItem(exError.Message.ToString, "0"))
+            ElementoLLenar.Items.Add(New ListItem(exError.Message, "0"))
             Return ElementoLLenar
         End Try
 

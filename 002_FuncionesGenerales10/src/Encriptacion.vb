@@ -468,7 +468,7 @@ nuevoCiclo:
         cadena = pCadena
 
         For i = 0 To cadena.Length - 1
-            Caracter = cadena.Substring(CInt(i), 1)
+            Caracter = cadena.Substring(i, 1)
             If Not CaracterValido(CChar(Caracter)) Then
                 resultado = resultado & "T"
             Else
@@ -485,7 +485,7 @@ nuevoCiclo:
         'Salidas     : True or False
         'Desarrollo  : Ago 31/06
 
-        Dim salida As Integer = CInt(Asc(pChar))
+        Dim salida As Integer = Asc(pChar)
 
         Select Case salida
 
@@ -704,7 +704,7 @@ nuevoCiclo:
             End With
 
         Catch ex As Exception
-            Obtener_Informacion_de_Cadena_Parametros = ex.Message.ToString
+            Obtener_Informacion_de_Cadena_Parametros = ex.Message
         End Try
 
     End Function

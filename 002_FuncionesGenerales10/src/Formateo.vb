@@ -1297,14 +1297,14 @@ Public Class Formateo
                 If sCadena(1).Length < Decimales_a_Truncar Then
                     sDecimales = Rellenado_de_Cadena(sCadena(1), Decimales_a_Truncar, False, "0", False)
                 Else
-                    sDecimales = sCadena(1).ToString.Substring(0, Decimales_a_Truncar)
+                    sDecimales = sCadena(1).Substring(0, Decimales_a_Truncar)
                 End If
             End If
             sResultado = sEntero & "." & sDecimales
             Return sResultado
         Catch ex As Exception
             ' A failure comes back as "0|" plus the message.
-            sResultado = "0|" & ex.Message.ToString
+            sResultado = "0|" & ex.Message
             Return sResultado
         End Try
     End Function
@@ -1413,7 +1413,7 @@ Public Class Formateo
                 Return sCadena
             End If
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
     End Function
 

@@ -70,7 +70,7 @@ Public Class FuncionesArchivosLog
             sw.Close()
             Return "1"
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
     End Function
     ''' <summary>

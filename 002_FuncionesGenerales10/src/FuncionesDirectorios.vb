@@ -30,7 +30,7 @@ Public Class FuncionesDirectorios
             Return "1"
 
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
 
 

@@ -76,7 +76,7 @@ Public Class Funciones_Imagenes
             wcServicioTinypng.DownloadFile(wcServicioTinypng.ResponseHeaders("Location"), output)
             sRespuesta = "1"
         Catch ex As Exception
-            sRespuesta = ex.Message.ToString
+            sRespuesta = ex.Message
         End Try
 
         Return sRespuesta
@@ -111,7 +111,7 @@ Public Class Funciones_Imagenes
 
             sResultado = "1"
         Catch ex As Exception
-            sResultado = ex.Message.ToString
+            sResultado = ex.Message
         End Try
 
         Return sResultado

@@ -338,9 +338,9 @@ Public Class OperacionDataSet
         strg_Ordenamiento = dg_General.Attributes("SortExpr")
         ' With no "SortExpr" attribute on the grid, the default view is returned with whatever
         ' sort it already had.
-        If strg_Ordenamiento Is Nothing = False AndAlso strg_Ordenamiento.ToString <> "" Then
+        If strg_Ordenamiento IsNot Nothing AndAlso strg_Ordenamiento <> "" Then
             MyDv_Ordenado = ds_General.Tables(myObj).DefaultView
-            MyDv_Ordenado.Sort = strg_Ordenamiento.ToString
+            MyDv_Ordenado.Sort = strg_Ordenamiento
             Return MyDv_Ordenado
         Else
             Return MyDv_Ordenado
@@ -369,9 +369,9 @@ Public Class OperacionDataSet
         ' result is the table's default view, so the sort stays on the table.
         MyDv_Ordenado.Sort = strg_Ordenamiento & " " & Orden 'Ordenamiento del Dataset
 
-        If strg_Ordenamiento Is Nothing = False AndAlso strg_Ordenamiento.ToString <> "" Then
+        If strg_Ordenamiento IsNot Nothing AndAlso strg_Ordenamiento <> "" Then
             MyDv_Ordenado = MyDataSet.Tables(myObj).DefaultView
-            MyDv_Ordenado.Sort = strg_Ordenamiento.ToString & " " & Orden
+            MyDv_Ordenado.Sort = strg_Ordenamiento & " " & Orden
             Return MyDv_Ordenado
         Else
             Return MyDv_Ordenado
@@ -459,9 +459,9 @@ Public Class OperacionDataSet
 
                 If aListadoCampos(2) = "I" Or aListadoCampos(2) = "i" Then
                     ' Val reads the leading number, so "42abc" gives 42 and "abc" gives 0.
-                    NewRenglon(aListadoCampos(0)) = Val(aListadoCampos(1).ToString)
+                    NewRenglon(aListadoCampos(0)) = Val(aListadoCampos(1))
                 ElseIf aListadoCampos(2) = "S" Or aListadoCampos(2) = "s" Then
-                    NewRenglon(aListadoCampos(0)) = aListadoCampos(1).ToString
+                    NewRenglon(aListadoCampos(0)) = aListadoCampos(1)
                 End If
 
                 i += 1
@@ -536,9 +536,9 @@ Public Class OperacionDataSet
                 aListadoCampos = sCampos(i).Split("|")
 
                 If aListadoCampos(2) = "I" Or aListadoCampos(2) = "i" Then
-                    NewRenglon(aListadoCampos(0)) = Val(aListadoCampos(1).ToString)
+                    NewRenglon(aListadoCampos(0)) = Val(aListadoCampos(1))
                 ElseIf aListadoCampos(2) = "S" Or aListadoCampos(2) = "s" Then
-                    NewRenglon(aListadoCampos(0)) = aListadoCampos(1).ToString
+                    NewRenglon(aListadoCampos(0)) = aListadoCampos(1)
                 End If
 
                 i += 1

@@ -54,7 +54,7 @@ Public Class Operaciones_SQL
             ' On any failure the connection is closed and the caller gets an error DataSet with
             ' code "0" and the exception message.
             cnBD.Close()
-            Return (oValidaciones.CreaDataSetError("0", ex.Message.ToString))
+            Return (oValidaciones.CreaDataSetError("0", ex.Message))
         End Try
 
     End Function
