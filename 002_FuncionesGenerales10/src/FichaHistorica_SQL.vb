@@ -89,15 +89,15 @@ Public Class FichaHistorica_SQL
     ''' procedure returns them. No sorting is done here.
     ''' </summary>
     Public Function F_ObtenerFichaDetalle(ByVal sID_Ficha As String, ByVal sCadena_Conexion As String) As String
-        Dim sFicha As New DataSet
+        Dim dsFicha As New DataSet
         ' The detail ID, detail and status arguments are "T", the only non-numeric value the
         ' validator accepts for the ID and status fields.
-        sFicha = F_GET_TBL_FICHAHISTORICADET("T", sID_Ficha, "T", "T", sCadena_Conexion)
+        dsFicha = F_GET_TBL_FICHAHISTORICADET("T", sID_Ficha, "T", "T", sCadena_Conexion)
         Dim contador As Integer = 0
         Dim sResultado As String = ""
-        While contador < sFicha.Tables(0).Rows.Count
+        While contador < dsFicha.Tables(0).Rows.Count
             ' Each piece is joined as stored, so a space at a 50-character boundary stays.
-            sResultado = sResultado & sFicha.Tables(0).Rows(contador).Item("DETALLE")
+            sResultado = sResultado & dsFicha.Tables(0).Rows(contador).Item("DETALLE")
             contador = contador + 1
         End While
         Return sResultado
